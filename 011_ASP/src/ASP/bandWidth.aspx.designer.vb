@@ -1,0 +1,55 @@
+Option Strict On
+Option Explicit On
+
+
+Namespace ASP
+<System.Runtime.CompilerServices.CompilerGlobalScope()>
+Public Class bandwidth_aspx
+    Inherits Global.bandWidth
+
+    Private Shared __initialized As Boolean
+    Private Shared __fileDependencies As Object
+
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Public Sub New()
+        Me.AppRelativeVirtualPath = "~/bandWidth.aspx"
+        If Not __initialized Then
+            Dim dependencies(1) As String
+            dependencies(0) = "~/bandWidth.aspx"
+            dependencies(1) = "~/bandWidth.aspx.vb"
+            __fileDependencies = GetWrappedFileDependencies(dependencies)
+            __initialized = True
+        End If
+        Server.ScriptTimeout = 30000000
+    End Sub
+
+    Protected Overrides ReadOnly Property SupportAutoEvents() As Boolean
+        Get
+            Return False
+        End Get
+    End Property
+
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Private Sub __BuildControlTree(ByVal __ctrl As bandwidth_aspx)
+        InitializeCulture()
+    End Sub
+
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overrides Sub FrameworkInitialize()
+        MyBase.FrameworkInitialize()
+        __BuildControlTree(Me)
+        AddWrappedFileDependencies(__fileDependencies)
+        Request.ValidateInput()
+    End Sub
+
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Public Overrides Function GetTypeHashCode() As Integer
+        Return 5381
+    End Function
+
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Public Overrides Sub ProcessRequest(ByVal context As System.Web.HttpContext)
+        MyBase.ProcessRequest(context)
+    End Sub
+End Class
+End Namespace
