@@ -1,6 +1,6 @@
 Imports Microsoft.VisualBasic
 Imports System.Xml
-Imports HelpersTerziusPublic
+Imports HelpersObnorelPublic
 Imports System.Data.SqlClient
 Imports System.ComponentModel
 Imports System.Web
@@ -232,14 +232,14 @@ Public Class Global_WebPhoneAPI
                 End If
 
 
-                settings = HelpersTerziusPublic.XML.Converts.IndentXML(xmlDocUser)
+                settings = HelpersObnorelPublic.XML.Converts.IndentXML(xmlDocUser)
 
                 Dim save_settings_result As Boolean
 
 
 
                 Dim user_fvp As New List(Of SQL2.FieldValue)
-                user_fvp.Add(New HelpersTerziusPublic.SQL2.FieldValue("settings", settings))
+                user_fvp.Add(New HelpersObnorelPublic.SQL2.FieldValue("settings", settings))
 
                 save_settings_result = SQL2.SaveRow(DB_Tables.web_phone_api_users, user_fvp, "GUID", guid, False)
                 Dim result As New Global_WebPhoneAPI.Structures.Response.SaveSettings With {
@@ -258,13 +258,13 @@ Public Class Global_WebPhoneAPI
 
                     Dim dbUserWhere As String = Common.ArrayToString(q, " AND ")
                     Dim dataRow As DataRow = SQL2.SELECT_ROW_FROM_TABLE(DB_Tables.web_phone_api_users, dbUserWhere, True)
-                    Dim dbUser As Global_WebPhoneAPI.Structures.DB.WebPhoneAPI_User = HelpersTerziusPublic.Data.DataRowToGeneric(Of Global_WebPhoneAPI.Structures.DB.WebPhoneAPI_User)(dataRow)
+                    Dim dbUser As Global_WebPhoneAPI.Structures.DB.WebPhoneAPI_User = HelpersObnorelPublic.Data.DataRowToGeneric(Of Global_WebPhoneAPI.Structures.DB.WebPhoneAPI_User)(dataRow)
 
                     Dim userBuddies As New List(Of Global_WebPhoneAPI.Structures.DB.WebPhoneAPI_UserBuddies)
                     If Not String.IsNullOrEmpty(dbUser.GUID) Then
                         dbUserWhere = String.Format("UserGUID='{0}' AND Enabled=1", dbUser.GUID)
                         Dim dataTable As DataTable = SQL2.SELECT_FROM_TABLE(DB_Tables.web_phone_api_users_buddies, dbUserWhere, "")
-                        userBuddies = HelpersTerziusPublic.Data.DataTableToList(Of Global_WebPhoneAPI.Structures.DB.WebPhoneAPI_UserBuddies)(dataTable)
+                        userBuddies = HelpersObnorelPublic.Data.DataTableToList(Of Global_WebPhoneAPI.Structures.DB.WebPhoneAPI_UserBuddies)(dataTable)
                         userBuddies.ForEach(Sub(x) x.RegisterTimer = x.BLFRegisterTimer + (x.PresenceRegisterTimer << 15))
                     End If
 

@@ -2,12 +2,12 @@ Imports System.Text
 Imports System.Web
 Imports System.Web.UI.WebControls
 Imports System.Xml
-Imports WelvalixConsts
-Imports WelvalixLibs
-Imports WelvalixLibs.ServerLicense
-Imports HelpersWelvalix
-Imports HelpersWelvalix.Formatting
-Imports HelpersWelvalix.HelpersNinjaTools
+Imports AutoprovConsts
+Imports AutoprovLibs
+Imports AutoprovLibs.ServerLicense
+Imports HelpersAutoprov
+Imports HelpersAutoprov.Formatting
+Imports HelpersAutoprov.HelpersNinjaTools
 Imports HelpersObnorelPublic.Common
 Imports HelpersObnorelPublic.Enums
 Imports HelpersObnorelPublic.HTML
@@ -196,7 +196,7 @@ Public Class Global_pages
                     If DbIsAccessible() = False Then
                         ResponsePoll(urlParams, Errors.DBIsNotAccessible, False, Nothing) : Exit Sub
                     Else
-                        HelpersWelvalix.Application.SetApplicationGlobalVariable("AppVarName_Profiles", True)
+                        HelpersAutoprov.Application.SetApplicationGlobalVariable("AppVarName_Profiles", True)
                         performanceMonitor = True
                         GoTo 10
                     End If
@@ -418,7 +418,7 @@ ShutdownPollStatusUpdate:
                         foreignServerLicenseInfoCollected = True
                         ''------------------------------------------------ ...
                         Dim syncRetries As Int32 = 5
-                        Dim struct_sync As List(Of v2.Structures.Sync.SyncResult) = dbSync.PhoneLicensing.SyncLicenses(pXlic, struct_config, syncRetries, HelpersWelvalix.Enums.Sync.RequestType.ClientCheckLicense, URLParams.LicenseKey)
+                        Dim struct_sync As List(Of v2.Structures.Sync.SyncResult) = dbSync.PhoneLicensing.SyncLicenses(pXlic, struct_config, syncRetries, HelpersAutoprov.Enums.Sync.RequestType.ClientCheckLicense, URLParams.LicenseKey)
                         ''------------------------------------------------ ...
                         If struct_sync.Count > 0 AndAlso struct_sync.Item(0).Errors.Count = 0 Then    ''* operation successfull
                             ''------------------------------------------------ sync and commit was successfull
@@ -454,10 +454,10 @@ ReadShutdownVariables:
                         ElseIf struct_phone.ValidUntil.Year > 1899 And struct_phone.ValidUntil < Today Then
                             forcedDemo = ShutdownDemoIfDeviceLicenseExpired
                             forcedDemoReasonEnum = v2.Enums.ForceDemoReason.ExpiredValidUntil
-                        ElseIf struct_phone.PhoneStatus = HelpersWelvalix.Enums.PhoneStatus.NotRegistered Then
+                        ElseIf struct_phone.PhoneStatus = HelpersAutoprov.Enums.PhoneStatus.NotRegistered Then
                             forcedDemo = ShutdownDemoIfDeviceIsUnregistered
                             forcedDemoReasonEnum = v2.Enums.ForceDemoReason.PhoneStatus
-                        ElseIf struct_phone.PhoneStatus = HelpersWelvalix.Enums.PhoneStatus.Blacklisted Then
+                        ElseIf struct_phone.PhoneStatus = HelpersAutoprov.Enums.PhoneStatus.Blacklisted Then
                             forcedDemo = ShutdownDemoIfDeviceIsBanned
                             forcedDemoReasonEnum = v2.Enums.ForceDemoReason.PhoneStatus
                         End If
@@ -520,7 +520,7 @@ ReadShutdownVariables:
             XmlAppendNode(xml, xml.ChildNodes(1), "TimeStamp", New XmlNodeAttribute("Value", AprDate(Now)), "")
             ''------------------------------------------------< 
             ''------------------------------------------------> Message
-            XmlAppendNode(xml, xml.ChildNodes(1), "Message", New XmlNodeAttribute("Value", String.Concat(pXlic.welvalixURL, "message.aspx?type=8&lcid=", URLParams.LCID)), "")
+            XmlAppendNode(xml, xml.ChildNodes(1), "Message", New XmlNodeAttribute("Value", String.Concat(pXlic.autoprovURL, "message.aspx?type=8&lcid=", URLParams.LCID)), "")
             ''------------------------------------------------< 
             ''------------------------------------------------< 
             Dim errorsCloud As New List(Of v2017.Cloud.Exception)

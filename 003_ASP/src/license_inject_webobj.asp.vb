@@ -262,16 +262,16 @@ Public Class licensing_devMIA_license
 
     Protected Sub Page_Init(sender As Object, e As EventArgs) Handles Me.Init
 
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.js", True)
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.ak.js", True)
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Me.Page, "~/licensing/devMIA/bootstrap/bootstrap.min.js", True)
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/qwebchannel.js", True)
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.ak_countdown_1_2.js", True)
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.clipboard.js", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.js", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.ak.js", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Me.Page, "~/licensing/devMIA/bootstrap/bootstrap.min.js", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/qwebchannel.js", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.ak_countdown_1_2.js", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.clipboard.js", True)
 
-        HelpersTerziusPublic.Styles.RegisterStyleFile(Me.Page, "~/licensing/devMIA/bootstrap/bootstrap.css", True)
-        HelpersTerziusPublic.Styles.RegisterStyleFile(Me.Page, "~/licensing/devMIA/font-awesome/font-awesome-all.css", True)
-        HelpersTerziusPublic.Styles.RegisterStyleFile(Me.Page, "~/licensing/devMIA/styles/styles.css", True)
+        HelpersObnorelPublic.Styles.RegisterStyleFile(Me.Page, "~/licensing/devMIA/bootstrap/bootstrap.css", True)
+        HelpersObnorelPublic.Styles.RegisterStyleFile(Me.Page, "~/licensing/devMIA/font-awesome/font-awesome-all.css", True)
+        HelpersObnorelPublic.Styles.RegisterStyleFile(Me.Page, "~/licensing/devMIA/styles/styles.css", True)
 
         Try
             pXLicense = Application("AppVarName_License")
@@ -520,7 +520,7 @@ Public Class licensing_devMIA_license
 
             Me.Form.Controls.Add(git_TfrmLicenseSplash_footer)
 
-            HelpersTerziusPublic.HTML.AddCssClass(git_TfrmLicenseSplash_footer, "fixed-bottom")
+            HelpersObnorelPublic.HTML.AddCssClass(git_TfrmLicenseSplash_footer, "fixed-bottom")
             git_TfrmLicenseSplash_footer.Style.Add("z-index", "2003")
 
             Dim script_QueryStringCheck As New Text.StringBuilder
@@ -678,15 +678,15 @@ Public Class licensing_devMIA_license
             Dim activationKey_license_code_phoneids As AutoprovLibs.v1.KeysLicense.Autoprovisioning.JugglerKey.JugglerKeyPhoneID = pPageSettings.LicenseKey_ActuallyInUse.PhoneIDs.Find(Function(x) x.PhoneId = pRequest.LicID)
 
             If activationKey_license_code_phoneids IsNot Nothing Then
-                If Not HelpersTerziusPublic.Common.StringsEqual(activationKey_license_code_phoneids.SoftwareVersion, pRequest.BuildNumber) Then
+                If Not HelpersObnorelPublic.Common.StringsEqual(activationKey_license_code_phoneids.SoftwareVersion, pRequest.BuildNumber) Then
                     needsUpdate = True
                 End If
 
-                If Not HelpersTerziusPublic.Common.StringsEqual(activationKey_license_code_phoneids.WinUser, pRequest.LocalPCUsername) Then
+                If Not HelpersObnorelPublic.Common.StringsEqual(activationKey_license_code_phoneids.WinUser, pRequest.LocalPCUsername) Then
                     needsUpdate = True
                 End If
 
-                If Not HelpersTerziusPublic.Common.StringsEqual(activationKey_license_code_phoneids.LocalIP, pRequest.LocalUserIPAddress) Then
+                If Not HelpersObnorelPublic.Common.StringsEqual(activationKey_license_code_phoneids.LocalIP, pRequest.LocalUserIPAddress) Then
                     needsUpdate = True
                 End If
 
@@ -776,7 +776,7 @@ Public Class licensing_devMIA_license
             End If
 
             If pRequest.Window = HelpersLicenseForm.ParentWindow.SplashScreen Then
-                HelpersTerziusPublic.HTML.AddCssClass(git_TfrmLicenseSplash_landing, "git_common_hidden")
+                HelpersObnorelPublic.HTML.AddCssClass(git_TfrmLicenseSplash_landing, "git_common_hidden")
             End If
         End If
 
@@ -908,7 +908,7 @@ Public Class licensing_devMIA_license
             countdownElementID = div_TfrmLicenseSplash_trial_hint_countdown.ClientID
             countdownCSSClass = "div_ak_countdown div_ak_countdown_S"
             countdownInitialSeconds = 35
-            HelpersTerziusPublic.HTML.AddCssClass(git_goto_license_trial_link, "main_text_for_countdown")
+            HelpersObnorelPublic.HTML.AddCssClass(git_goto_license_trial_link, "main_text_for_countdown")
         End If
 
         If Not String.IsNullOrEmpty(countdownElementID) Then
@@ -932,16 +932,16 @@ Public Class licensing_devMIA_license
         git_license_status.Visible = True
         lbl_license_status.Text = text
 
-        HelpersTerziusPublic.HTML.AddCssClass(git_license_status, IIf(isOK, css_div_ok, css_div_nok))
-        HelpersTerziusPublic.HTML.AddCssClass(i_license_status, IIf(isOK, css_i_ok, css_i_nok))
+        HelpersObnorelPublic.HTML.AddCssClass(git_license_status, IIf(isOK, css_div_ok, css_div_nok))
+        HelpersObnorelPublic.HTML.AddCssClass(i_license_status, IIf(isOK, css_i_ok, css_i_nok))
     End Sub
 
     Private Sub SetDiv_license_info(isOK As Boolean, text As String)
         lbl_license_info.Visible = True
         lbl_license_info.Text = text
 
-        HelpersTerziusPublic.HTML.AddCssClass(git_license_info, IIf(isOK, css_div_ok, css_div_nok))
-        HelpersTerziusPublic.HTML.AddCssClass(i_license_info, IIf(isOK, css_i_ok, css_i_nok))
+        HelpersObnorelPublic.HTML.AddCssClass(git_license_info, IIf(isOK, css_div_ok, css_div_nok))
+        HelpersObnorelPublic.HTML.AddCssClass(i_license_info, IIf(isOK, css_i_ok, css_i_nok))
     End Sub
 
     Private Sub SetDiv_license_summary(thisActivationKey As AutoprovLibs.v1.KeysLicense.Autoprovisioning.JugglerKey)
@@ -1008,7 +1008,7 @@ Public Class licensing_devMIA_license
         onSuccess.AppendFormat(crlf & "$('#{0}').AK_AjaxCheckOK( {{ html:check_message, addClass:check_class }} );",
                                span_check.ClientID)
 
-        Return HelpersTerziusPublic.jQuery.jQueryAjax(targetURL,
+        Return HelpersObnorelPublic.jQuery.jQueryAjax(targetURL,
                                           pJS_ajax_timeout,
                                           "",
                                           onSuccess.ToString(),
@@ -1087,7 +1087,7 @@ Public Class licensing_devMIA_license
         onSuccess.AppendFormat(crlf & "$('#{0}').AK_AjaxCheckOK( {{ html:check_message, addClass:check_class }} );",
                                span_check.ClientID)
 
-        Return HelpersTerziusPublic.jQuery.jQueryAjax(targetURL,
+        Return HelpersObnorelPublic.jQuery.jQueryAjax(targetURL,
                                           pJS_ajax_timeout,
                                           postData,
                                           onSuccess.ToString(),
@@ -1123,7 +1123,7 @@ Public Class licensing_devMIA_license
         onSuccess.AppendFormat(crlf & "$('#{0}').AK_AjaxCheckOK( {{ html:check_message, addClass:check_class }} );",
                                span_check.ClientID)
 
-        Return HelpersTerziusPublic.jQuery.jQueryAjax(targetURL,
+        Return HelpersObnorelPublic.jQuery.jQueryAjax(targetURL,
                                           pJS_ajax_timeout,
                                           postData,
                                           onSuccess.ToString(),
@@ -1154,7 +1154,7 @@ Public Class licensing_devMIA_license
         onSuccess.AppendFormat(crlf & "$('#{0}').AK_AjaxCheckOK( {{ html:check_message, addClass:check_class }} );",
                                span_check.ClientID)
 
-        Return HelpersTerziusPublic.jQuery.jQueryAjax(targetURL,
+        Return HelpersObnorelPublic.jQuery.jQueryAjax(targetURL,
                                           pJS_ajax_timeout,
                                           "",
                                           onSuccess.ToString(),
@@ -1189,7 +1189,7 @@ Public Class licensing_devMIA_license
         onSuccess.AppendFormat(crlf & "$('#{0}').AK_AjaxCheckOK( {{ html:check_message, addClass:check_class }} );",
                                span_check.ClientID)
 
-        Return HelpersTerziusPublic.jQuery.jQueryAjax(targetURL,
+        Return HelpersObnorelPublic.jQuery.jQueryAjax(targetURL,
                                           pJS_ajax_timeout,
                                           postData,
                                           onSuccess.ToString(),
@@ -1600,7 +1600,7 @@ Public Class licensing_devMIA_license
                                                      HelpersLicenseForm.Formatting.FormatCode(act.LicenseKey),
                                                      HelpersLicenseForm.Formatting.FormatCodeHidden(act.LicenseKey))
 
-                    Dim formattedValidUntil As String = IIf(act.IsTestKey, HelpersTerziusPublic.Common.MySqlDate(act.ValidUntil, True), "&infin;")
+                    Dim formattedValidUntil As String = IIf(act.IsTestKey, HelpersObnorelPublic.Common.MySqlDate(act.ValidUntil, True), "&infin;")
                     Dim isExpired As Boolean = act.IsTestKey AndAlso act.ValidUntil < Now
                     Dim row As New TableRow
 

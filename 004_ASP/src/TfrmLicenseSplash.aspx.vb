@@ -172,18 +172,18 @@ Public Class licensing_calranex_v2_license_TfrmLicenseSplash
         Consts.Licensing.TEMP_Counter = CInt(0)
 
         'register javascript file - jQuery
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.js", True)
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.ak.js", True)
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.ak_countdown_1_1.js", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.js", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.ak.js", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.ak_countdown_1_1.js", True)
 
         'register javascript file - Bootstrap
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Me.Page, "~/licensing/calranex/assets/bootstrap-3.4.1.js", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Me.Page, "~/licensing/calranex/assets/bootstrap-3.4.1.js", True)
 
         'register style file - Bootstrap
-        HelpersTerziusPublic.Styles.RegisterStyleFile(Me.Page, "~/licensing/calranex/assets/bootstrap-3.4.1.css", True)
+        HelpersObnorelPublic.Styles.RegisterStyleFile(Me.Page, "~/licensing/calranex/assets/bootstrap-3.4.1.css", True)
 
         'register style file - page
-        HelpersTerziusPublic.Styles.RegisterStyleFile(Me.Page, "~/licensing/calranex-v2/assets/styles.css", True)
+        HelpersObnorelPublic.Styles.RegisterStyleFile(Me.Page, "~/licensing/calranex-v2/assets/styles.css", True)
 
         'HELPER - Get License
 
@@ -511,17 +511,17 @@ Public Class licensing_calranex_v2_license_TfrmLicenseSplash
                 If phoneID IsNot Nothing Then
 
                     'check for PhoneID SoftwareVersion
-                    If Not HelpersTerziusPublic.Common.StringsEqual(phoneID.SoftwareVersion, pRequest.BuildNumber) Then 'because of queryString change
+                    If Not HelpersObnorelPublic.Common.StringsEqual(phoneID.SoftwareVersion, pRequest.BuildNumber) Then 'because of queryString change
                         updatePhoneID = True
                     End If
 
                     'check for PhoneID WinUser
-                    If Not HelpersTerziusPublic.Common.StringsEqual(phoneID.WinUser, pRequest.LocalPCUsername) Then 'because of queryString change
+                    If Not HelpersObnorelPublic.Common.StringsEqual(phoneID.WinUser, pRequest.LocalPCUsername) Then 'because of queryString change
                         updatePhoneID = True
                     End If
 
                     'check for PhoneID LocalIP
-                    If Not HelpersTerziusPublic.Common.StringsEqual(phoneID.LocalIP, pRequest.LocalUserIPAddress) Then 'because of queryString change
+                    If Not HelpersObnorelPublic.Common.StringsEqual(phoneID.LocalIP, pRequest.LocalUserIPAddress) Then 'because of queryString change
                         updatePhoneID = True
                     End If
 
@@ -878,7 +878,7 @@ Public Class licensing_calranex_v2_license_TfrmLicenseSplash
         sbOnSuccess.AppendLine("  _fn_showMessage({ html: check_message, isSuccess: isSuccess });")
 
         'build AJAX
-        Dim sbAjax As Text.StringBuilder = HelpersTerziusPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, data, sbOnSuccess.ToString, sbOnError.ToString, "")
+        Dim sbAjax As Text.StringBuilder = HelpersObnorelPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, data, sbOnSuccess.ToString, sbOnError.ToString, "")
 
         'function
         Return sbAjax
@@ -915,7 +915,7 @@ Public Class licensing_calranex_v2_license_TfrmLicenseSplash
         sbOnSuccess.AppendLine("  _fn_showMessage({ html: check_message, isSuccess: isSuccess });")
 
         'build AJAX
-        Dim sbAjax As Text.StringBuilder = HelpersTerziusPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, "", sbOnSuccess.ToString, sbOnError.ToString, "")
+        Dim sbAjax As Text.StringBuilder = HelpersObnorelPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, "", sbOnSuccess.ToString, sbOnError.ToString, "")
 
         'function
         Return sbAjax
@@ -953,7 +953,7 @@ Public Class licensing_calranex_v2_license_TfrmLicenseSplash
         sbOnSuccess.AppendLine("  _fn_showMessage({ html: check_message, isSuccess: isSuccess });")
 
         'build AJAX
-        Dim sbAjax As Text.StringBuilder = HelpersTerziusPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, data, sbOnSuccess.ToString, sbOnError.ToString, "")
+        Dim sbAjax As Text.StringBuilder = HelpersObnorelPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, data, sbOnSuccess.ToString, sbOnError.ToString, "")
 
         'function
         Return sbAjax
@@ -992,7 +992,7 @@ Public Class licensing_calranex_v2_license_TfrmLicenseSplash
 
         'build AJAX call
         Dim sbAfterCall As New Text.StringBuilder
-        Dim sbAjax As Text.StringBuilder = HelpersTerziusPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, data, sbOnSuccess.ToString, sbOnError.ToString, sbAfterCall.ToString)
+        Dim sbAjax As Text.StringBuilder = HelpersObnorelPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, data, sbOnSuccess.ToString, sbOnError.ToString, sbAfterCall.ToString)
 
         'function
         Return sbAjax
@@ -1029,7 +1029,7 @@ Public Class licensing_calranex_v2_license_TfrmLicenseSplash
         sbOnSuccess.AppendLine("  _fn_showMessage({ html: check_message, isSuccess: isSuccess });")
 
         'build AJAX call
-        Dim sbAjax As Text.StringBuilder = HelpersTerziusPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, "", sbOnSuccess.ToString, sbOnError.ToString, "")
+        Dim sbAjax As Text.StringBuilder = HelpersObnorelPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, "", sbOnSuccess.ToString, sbOnError.ToString, "")
 
         'function
         Return sbAjax

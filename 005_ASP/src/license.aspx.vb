@@ -6,7 +6,7 @@ Imports AutoprovLibs.v2
 
 Imports HelpersAutoprov
 Imports HelpersLicensing_2015
-Imports HelpersTerziusPublic
+Imports HelpersObnorelPublic
 
 Partial Class licensing_classic_license_TfrmLicenseSplash
     Inherits System.Web.UI.Page
@@ -71,15 +71,15 @@ Partial Class licensing_classic_license_TfrmLicenseSplash
         '   ##############################################################
         '   ### REGISTER JS/CSS
         '   ##############################################################
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Page, "~/js/jquery.js", True)
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Page, "~/js/jquery.ak.js", True)
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Page, "~/js/jquery.ak_countdown_1_2.js", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Page, "~/js/jquery.js", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Page, "~/js/jquery.ak.js", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Page, "~/js/jquery.ak_countdown_1_2.js", True)
 
-        HelpersTerziusPublic.Styles.RegisterStyleFile(Page, "~/licensing/devMIA/font-awesome/font-awesome-all.css", True)
+        HelpersObnorelPublic.Styles.RegisterStyleFile(Page, "~/licensing/devMIA/font-awesome/font-awesome-all.css", True)
         If Request.QueryString("browser") = "firefox" Then
-            HelpersTerziusPublic.Styles.RegisterStyleFile(Page, "~/licensing/classic/styles/classic_browser.css", True)
+            HelpersObnorelPublic.Styles.RegisterStyleFile(Page, "~/licensing/classic/styles/classic_browser.css", True)
         Else
-            HelpersTerziusPublic.Styles.RegisterStyleFile(Page, "~/licensing/classic/styles/classic.css", True)
+            HelpersObnorelPublic.Styles.RegisterStyleFile(Page, "~/licensing/classic/styles/classic.css", True)
             Response.Redirect("temp.aspx" & (Request.Url.Query))
         End If
         '   ##############################################################

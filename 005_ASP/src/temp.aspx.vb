@@ -12,7 +12,7 @@ Public Class licensing_classic_temp
         hid_SoftphoneSession.Value = HelpersAutoprov.HelpersNinjaTools.EncryptString(pRequest.SessionID, pRequest.SessionID)
 
         ' Terminate's click handler at page end needs jQuery.
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.js", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.js", True)
     End Sub
 
 End Class

@@ -1,4 +1,4 @@
-Imports AutoprovLibs, HelpersAutoprov, HelpersLicensing_2015, HelpersLicenseForm, HelpersTerziusPublic, Resources
+Imports AutoprovLibs, HelpersAutoprov, HelpersLicensing_2015, HelpersLicenseForm, HelpersObnorelPublic, Resources
 Imports AutoprovConsts, HelpersAutoprov.Enums
 Imports System.Text
 
@@ -193,7 +193,7 @@ Partial Class licensing_dalmetro_license
         sb.AppendFormat(n & "  $('#{0}').fadeIn();", div_check_wrapper.ClientID)
         sb.AppendFormat(n & "  $('#{0}').fadeOut();", div_loading_wrapper.ClientID)
 
-        Return HelpersTerziusPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, "", sbOK.ToString, sbError.ToString, sb.ToString)
+        Return HelpersObnorelPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, "", sbOK.ToString, sbError.ToString, sb.ToString)
 
     End Function
 
@@ -228,7 +228,7 @@ Partial Class licensing_dalmetro_license
         sb.AppendFormat(n & "  $('#{0}').fadeIn();", div_check_wrapper.ClientID)
         sb.AppendFormat(n & "  $('#{0}').fadeOut();", div_loading_wrapper.ClientID)
 
-        Return HelpersTerziusPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, "", sbOK.ToString, sbError.ToString, sb.ToString)
+        Return HelpersObnorelPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, "", sbOK.ToString, sbError.ToString, sb.ToString)
 
     End Function
 

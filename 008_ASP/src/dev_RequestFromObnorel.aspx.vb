@@ -18,18 +18,18 @@ Public Class dev_dev_RequestFromObnorel
     ''' Runs on the button's Init, so the request is sent on every page load, not only on click.
     ''' </summary>
     Private Sub btn_request_Init(sender As Object, e As EventArgs) Handles btn_request.Init
-        Dim cfg = WelvalixLibs.v2.Config.GetConfig(True, 0)
+        Dim cfg = AutoprovLibs.v2.Config.GetConfig(True, 0)
 
 
         ' The same session id goes in the URL and serves as the serialization key, for both
         ' sending the request and reading the reply.
         Dim pSessionID = HelpersObnorelPublic.Common.NewGUID(32)
-        Dim uri = String.Format(pServiceURL, pSessionID, CInt(WelvalixSharedLibs.Structures.ObnorelAdmin.Request.RequestType.P2P_EnableEncryption))
+        Dim uri = String.Format(pServiceURL, pSessionID, CInt(AutoprovSharedLibs.Structures.ObnorelAdmin.Request.RequestType.P2P_EnableEncryption))
 
 
-        Dim requ As New WelvalixSharedLibs.Structures.ObnorelAdmin.Request.RequestEnableP2PEncryption()
+        Dim requ As New AutoprovSharedLibs.Structures.ObnorelAdmin.Request.RequestEnableP2PEncryption()
         requ.TimeStamp = Now()
-        requ.RequestType = WelvalixSharedLibs.Structures.ObnorelAdmin.Request.RequestType.P2P_EnableEncryption
+        requ.RequestType = AutoprovSharedLibs.Structures.ObnorelAdmin.Request.RequestType.P2P_EnableEncryption
         requ.CustomerGUID = pCustomerGUID
         requ.InvoiceGUID = pInvoiceGUID
         requ.ArticleGUID = pArticleGUID
@@ -44,7 +44,7 @@ Public Class dev_dev_RequestFromObnorel
         ' arguments.
         HelpersObnorelPublic.HTTP.RequestPostFromURL(uri, data, 60, response, responseCode, exp)
 
-        Dim objResp = HelpersObnorelPublic.Data.DeserializeObject(Of WelvalixSharedLibs.Structures.ObnorelAdmin.Response.ResponseEnableP2PEncryption)(response, True, pSessionID)
+        Dim objResp = HelpersObnorelPublic.Data.DeserializeObject(Of AutoprovSharedLibs.Structures.ObnorelAdmin.Response.ResponseEnableP2PEncryption)(response, True, pSessionID)
     End Sub
 
 End Class

@@ -55,7 +55,7 @@ Public Class dev_dev_yoda
             Public Property cu As String
         End Class
         Public Sub New()
-            Dim lic = CType(HttpContext.Current.Application("AppVarName_License"), WelvalixLibs.ServerLicense.Lic)
+            Dim lic = CType(HttpContext.Current.Application("AppVarName_License"), AutoprovLibs.ServerLicense.Lic)
 
             Dim req As HttpRequest = HttpContext.Current.Request
             Dim sessionid As String = req("sessionid")
@@ -66,7 +66,7 @@ Public Class dev_dev_yoda
                 ' UrlDecode turns '+' into a space, which breaks Base64, so spaces are turned back
                 ' into '+' before decrypting. If decryption throws, chk keeps the raw request
                 ' value.
-                chk = HelpersWelvalix.HelpersNinjaTools.DecryptString(Replace(HttpUtility.UrlDecode(chk, System.Text.Encoding.UTF8), " ", "+"), "YOUR_ENCRYPTION_KEY")
+                chk = HelpersAutoprov.HelpersNinjaTools.DecryptString(Replace(HttpUtility.UrlDecode(chk, System.Text.Encoding.UTF8), " ", "+"), "YOUR_ENCRYPTION_KEY")
             Catch ex As Exception
 
             End Try
@@ -75,7 +75,7 @@ Public Class dev_dev_yoda
             Try
                 ' The str parameter is encrypted with the sessionid value as its key, not with the
                 ' fixed key used for chk.
-                str = HelpersWelvalix.HelpersNinjaTools.DecryptString(Replace(HttpUtility.UrlDecode(str, System.Text.Encoding.UTF8), " ", "+"), sessionid)
+                str = HelpersAutoprov.HelpersNinjaTools.DecryptString(Replace(HttpUtility.UrlDecode(str, System.Text.Encoding.UTF8), " ", "+"), sessionid)
             Catch ex As Exception
 
             End Try

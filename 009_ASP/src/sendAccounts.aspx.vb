@@ -1,6 +1,6 @@
 Imports System.Net
 Imports System.Text
-Imports HelpersTerziusPublic
+Imports HelpersObnorelPublic
 Imports System.Xml
 Imports AutoprovLibs
 
@@ -21,8 +21,8 @@ Partial Public Class dev_xmlAccountsImporter_sendAccounts
     End Function
 
     Private Sub CreateSet_Linear(agentsCount As Integer)
-        Dim ff As IList(Of dbFirstname) = HelpersTerziusPublic.Data.DataTableToList(Of dbFirstname)(HelpersTerziusPublic.SQL2.SELECT_FROM_TABLE("_temp_first", "", ""))
-        Dim ll As IList(Of dbLastname) = HelpersTerziusPublic.Data.DataTableToList(Of dbLastname)(HelpersTerziusPublic.SQL2.SELECT_FROM_TABLE("_temp_last", "", ""))
+        Dim ff As IList(Of dbFirstname) = HelpersObnorelPublic.Data.DataTableToList(Of dbFirstname)(HelpersObnorelPublic.SQL2.SELECT_FROM_TABLE("_temp_first", "", ""))
+        Dim ll As IList(Of dbLastname) = HelpersObnorelPublic.Data.DataTableToList(Of dbLastname)(HelpersObnorelPublic.SQL2.SELECT_FROM_TABLE("_temp_last", "", ""))
         Dim d As System.Xml.XmlDocument = XML.XmlBuilder.XmlInitXmlDoc("Provisioning")
         Dim xmlTasks As XmlNode = XML.XmlBuilder.XmlAppendNode(d, d.ChildNodes(1), "Tasks", "")
         Dim _rootAttributes As New List(Of XML.XmlBuilder.XmlNodeAttribute)
@@ -76,8 +76,8 @@ Partial Public Class dev_xmlAccountsImporter_sendAccounts
         d.Save(String.Format("C:\NinjaAutoprovAppData\data_{0:yyyyMMdd_HHmmss}_{1}.xml", Now, agentsCount))
     End Sub
     Private Sub CreateSet_Tree(agentsCount As Integer)
-        Dim ff As IList(Of dbFirstname) = HelpersTerziusPublic.Data.DataTableToList(Of dbFirstname)(HelpersTerziusPublic.SQL2.SELECT_FROM_TABLE("_temp_first", "", ""))
-        Dim ll As IList(Of dbLastname) = HelpersTerziusPublic.Data.DataTableToList(Of dbLastname)(HelpersTerziusPublic.SQL2.SELECT_FROM_TABLE("_temp_last", "", ""))
+        Dim ff As IList(Of dbFirstname) = HelpersObnorelPublic.Data.DataTableToList(Of dbFirstname)(HelpersObnorelPublic.SQL2.SELECT_FROM_TABLE("_temp_first", "", ""))
+        Dim ll As IList(Of dbLastname) = HelpersObnorelPublic.Data.DataTableToList(Of dbLastname)(HelpersObnorelPublic.SQL2.SELECT_FROM_TABLE("_temp_last", "", ""))
         Dim d As System.Xml.XmlDocument = XML.XmlBuilder.XmlInitXmlDoc("Provisioning")
         Dim xmlTasks As XmlNode = XML.XmlBuilder.XmlAppendNode(d, d.ChildNodes(1), "Tasks", "")
         Dim _rootAttributes As New List(Of XML.XmlBuilder.XmlNodeAttribute)
@@ -215,7 +215,7 @@ Partial Public Class dev_xmlAccountsImporter_sendAccounts
                              .ExceptionType = AutoprovLibs.v2.Structures.XmlAccountsImporter_Response.ExType.InternalServerError,
                              .ExceptionMessage = lastErrorText
                          })
-            Dim respXml As XmlDocument = HelpersTerziusPublic.Data.GenericToXML(Of AutoprovLibs.v2.Structures.XmlAccountsImporter_Response)(r, "")
+            Dim respXml As XmlDocument = HelpersObnorelPublic.Data.GenericToXML(Of AutoprovLibs.v2.Structures.XmlAccountsImporter_Response)(r, "")
             xmlResp.LoadXml(respXml.OuterXml)
             lit_xml.Text = Server.HtmlEncode(XML.Converts.IndentXML(xmlResp))
 

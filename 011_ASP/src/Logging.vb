@@ -54,7 +54,7 @@ Friend Class Logging
                     End If
                 Next
 
-                Dim smtpConfig As New HelpersTerziusPublic.Structures.SMTP(
+                Dim smtpConfig As New HelpersObnorelPublic.Structures.SMTP(
                     "mail.provider.example",
                     25,
                     False,
@@ -62,17 +62,17 @@ Friend Class Logging
                     "SMTP_PASSWORD_PLACEHOLDER",
                     "system@melvarex.com",
                     "weltavo.com")
-                Dim lstEmailsReceiver As New List(Of HelpersTerziusPublic.EMail.EmailReceiver)
+                Dim lstEmailsReceiver As New List(Of HelpersObnorelPublic.EMail.EmailReceiver)
                 lstEmailsReceiver.Add(
-                    New HelpersTerziusPublic.EMail.EmailReceiver(
-                        HelpersTerziusPublic.EMail.EmailReceiverType.regular,
+                    New HelpersObnorelPublic.EMail.EmailReceiver(
+                        HelpersObnorelPublic.EMail.EmailReceiverType.regular,
                         "cytetro@melvarex.com"))
 
                 Dim mailSubject As String = String.Format("weltavo.com logging, log_type {0} ({1})", CInt(theLogType), theLogType)
 
-                Dim mailBody As String = HelpersTerziusPublic.HTML.RenderControl(divBody)
+                Dim mailBody As String = HelpersObnorelPublic.HTML.RenderControl(divBody)
 
-                HelpersTerziusPublic.EMail.SendMail(smtpConfig, lstEmailsReceiver, mailSubject, mailBody, Nothing, "")
+                HelpersObnorelPublic.EMail.SendMail(smtpConfig, lstEmailsReceiver, mailSubject, mailBody, Nothing, "")
                 Exit For
             Next
 

@@ -1,9 +1,9 @@
 Imports System.Data
 Imports System.Web
-Imports HelpersTerziusPublic.Common
+Imports HelpersObnorelPublic.Common
 Imports AutoprovLibs
 Imports HelpersAutoprov
-Imports HelpersTerziusPublic
+Imports HelpersObnorelPublic
 
 Friend Class PhoneLicensing
 
@@ -15,7 +15,7 @@ Friend Class PhoneLicensing
             tmpDataField = DT.Rows(0)(fieldName)
         End If
 
-        GetDataFieldValue = HelpersTerziusPublic.Common.NotNullValue(tmpDataField, objType)
+        GetDataFieldValue = HelpersObnorelPublic.Common.NotNullValue(tmpDataField, objType)
     End Function
 
     Friend Shared Sub ResponseRequestLicense(useInternRequest As Boolean, licensingTrialDays As Integer)
@@ -23,11 +23,11 @@ Friend Class PhoneLicensing
         Dim request As HttpRequest = HttpContext.Current.Request
         Dim response As AutoprovSharedLibs.Licenser.RequestLicense = New AutoprovSharedLibs.Licenser.RequestLicense
         Dim legacySession = request.QueryString("sessionid") & "LICENSING_SESSION_KEY_PLACEHOLDER"
-        Dim requestData = HelpersTerziusPublic.InOut.StreamToByteArray(request.InputStream, request.ContentLength)
+        Dim requestData = HelpersObnorelPublic.InOut.StreamToByteArray(request.InputStream, request.ContentLength)
 
         Dim responseData As Byte()
         If requestData IsNot Nothing AndAlso requestData.Length > 0 Then
-            Dim DS As DataSet = HelpersTerziusPublic.Data.DeserializeDataset(requestData, True, legacySession)
+            Dim DS As DataSet = HelpersObnorelPublic.Data.DeserializeDataset(requestData, True, legacySession)
             If DS.Tables.Contains("Data") Then
                 Dim DT As DataTable = DS.Tables("Data")
 
@@ -87,10 +87,10 @@ Friend Class PhoneLicensing
                     ElseIf requestType = Enums.ServiceRequestType.GetShopCustomerLicenses Then
                         Dim DTcodes As System.Data.DataTable = Queries2.ShopLicenses.GetShopCustomerLicenseCodes(customerGUID, shopCustomerGUID, shopInvoiceGUID)
                         Dim caption As String = ""
-                        responseData = HelpersTerziusPublic.Data.SerializeObject(caption, DTcodes, legacySession)
+                        responseData = HelpersObnorelPublic.Data.SerializeObject(caption, DTcodes, legacySession)
                         If String.IsNullOrEmpty(caption) Then
                             response.TaskDone = True
-                            HelpersTerziusPublic.HTTP.ResponseBYTE(responseData, "data.bin", HTTP.ResponseType.StreamExcel, Nothing, False)
+                            HelpersObnorelPublic.HTTP.ResponseBYTE(responseData, "data.bin", HTTP.ResponseType.StreamExcel, Nothing, False)
                         End If
                         Exit Sub
 
@@ -116,7 +116,7 @@ Friend Class PhoneLicensing
                         End If
 
                         responseData = AutoprovLibs.v1.KeyRequester.BuildResponse(legacySession, HelpersAutoprov.Enums.ServiceRequestType.CreateLicenseCodeByInvoice, useExistingKey, licenseKey, IsTest)
-                        HelpersTerziusPublic.HTTP.ResponseBYTE(responseData, "data.bin", HelpersTerziusPublic.HTTP.ResponseType.StreamExcel, Nothing, False)
+                        HelpersObnorelPublic.HTTP.ResponseBYTE(responseData, "data.bin", HelpersObnorelPublic.HTTP.ResponseType.StreamExcel, Nothing, False)
 
                     ElseIf requestType = HelpersAutoprov.Enums.ServiceRequestType.DecreaseLicenseCounter Then
 
@@ -136,8 +136,8 @@ Friend Class PhoneLicensing
             response.Exception = New AutoprovSharedLibs.Licenser.RequestLicense.OBJ_Exception(AutoprovSharedLibs.Enums.ErrorTypes.Licenseing.MISSING_DATA)
         End If
 
-        responseData = HelpersTerziusPublic.Data.SerializeObject("", response, legacySession)
-        HelpersTerziusPublic.HTTP.ResponseBYTE(responseData, "data.bin", HelpersTerziusPublic.HTTP.ResponseType.StreamExcel, System.Text.Encoding.UTF8)
+        responseData = HelpersObnorelPublic.Data.SerializeObject("", response, legacySession)
+        HelpersObnorelPublic.HTTP.ResponseBYTE(responseData, "data.bin", HelpersObnorelPublic.HTTP.ResponseType.StreamExcel, System.Text.Encoding.UTF8)
     End Sub
 
 #End Region

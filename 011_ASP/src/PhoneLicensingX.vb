@@ -1,5 +1,5 @@
 Imports System.Web
-Imports HelpersTerziusPublic
+Imports HelpersObnorelPublic
 
 
 Friend Class PhoneLicensingX
@@ -9,9 +9,9 @@ Friend Class PhoneLicensingX
     Friend Shared Sub ResponseActivationKey(useInternRequest As Boolean)
         Dim request As HttpRequest = HttpContext.Current.Request
         Dim legacySession = request.QueryString("sessionid")
-        Dim requestData = HelpersTerziusPublic.InOut.StreamToByteArray(request.InputStream, request.ContentLength)
+        Dim requestData = HelpersObnorelPublic.InOut.StreamToByteArray(request.InputStream, request.ContentLength)
 
-        Dim requestObject = HelpersTerziusPublic.Data.DeserializeObject(Of AutoprovSharedLibs.Structures.Request.LicenseCodeSet)(requestData, True, legacySession)
+        Dim requestObject = HelpersObnorelPublic.Data.DeserializeObject(Of AutoprovSharedLibs.Structures.Request.LicenseCodeSet)(requestData, True, legacySession)
 
         If requestObject.RequestType = HelpersAutoprov.Enums.ServiceRequestType.GetLicenseCodeSetsByPhoneID Then
 
@@ -19,11 +19,11 @@ Friend Class PhoneLicensingX
             Dim serverLicenseCodeSet As AutoprovSharedLibs.Structures.LicenseCode
 
             '---------------------------------[
-            Dim DR = HelpersTerziusPublic.SQL2.SELECT_ROW_FROM_TABLE("ninja_key_license_codes", requestObject.LicenseCode.GUID, "GUID", "")
-            serverLicenseCodeSet = HelpersTerziusPublic.Data.DataRowToGeneric(Of AutoprovSharedLibs.Structures.LicenseCode)(DR)
+            Dim DR = HelpersObnorelPublic.SQL2.SELECT_ROW_FROM_TABLE("ninja_key_license_codes", requestObject.LicenseCode.GUID, "GUID", "")
+            serverLicenseCodeSet = HelpersObnorelPublic.Data.DataRowToGeneric(Of AutoprovSharedLibs.Structures.LicenseCode)(DR)
             tmpQuery = String.Format("LicenseKey='{0}'", If(requestObject.LicenseCode.LicenseKey, "").Replace("'", "''"))
-            Dim DTphoneIDs = HelpersTerziusPublic.SQL2.SELECT_FROM_TABLE("ninja_key_license_codes_phoneids", tmpQuery, "")
-            serverLicenseCodeSet.LicenseCodesPhoneIDs = HelpersTerziusPublic.Data.DataTableToList(Of AutoprovSharedLibs.Structures.LicenseCodesPhoneID)(DTphoneIDs)
+            Dim DTphoneIDs = HelpersObnorelPublic.SQL2.SELECT_FROM_TABLE("ninja_key_license_codes_phoneids", tmpQuery, "")
+            serverLicenseCodeSet.LicenseCodesPhoneIDs = HelpersObnorelPublic.Data.DataTableToList(Of AutoprovSharedLibs.Structures.LicenseCodesPhoneID)(DTphoneIDs)
 
             '<<------------------------------]
 
@@ -76,8 +76,8 @@ Friend Class PhoneLicensingX
 
             '-----------------------------------------------------------------------------------
 
-            Dim responseData = HelpersTerziusPublic.Data.SerializeObject(response, True, legacySession)
-            HelpersTerziusPublic.HTTP.ResponseBYTE(responseData, "data.bin", HelpersTerziusPublic.HTTP.ResponseType.StreamExcel, Nothing)
+            Dim responseData = HelpersObnorelPublic.Data.SerializeObject(response, True, legacySession)
+            HelpersObnorelPublic.HTTP.ResponseBYTE(responseData, "data.bin", HelpersObnorelPublic.HTTP.ResponseType.StreamExcel, Nothing)
 
         End If
     End Sub

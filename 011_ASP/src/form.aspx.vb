@@ -54,7 +54,7 @@ Public Class form
             .WriteEndDocument()
             .Close()
         End With
-        HelpersTerziusPublic.HTTP.ResponseBYTE(ms.ToArray, "form.xml", HelpersTerziusPublic.HTTP.ResponseType.StreamXML, Nothing, True)
+        HelpersObnorelPublic.HTTP.ResponseBYTE(ms.ToArray, "form.xml", HelpersObnorelPublic.HTTP.ResponseType.StreamXML, Nothing, True)
 
 
     End Sub

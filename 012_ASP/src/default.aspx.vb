@@ -96,10 +96,10 @@ Partial Public Class licensing_default_license
     End Enum
 
     Protected Sub Page_Init(sender As Object, e As EventArgs) Handles Me.Init
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Page, "~/js/jquery.js", True)
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Page, "~/js/jquery.ak.js", True)
-        HelpersTerziusPublic.Scripts.RegisterFileHeader(Page, "~/js/json_parser.js", True)
-        HelpersTerziusPublic.Styles.RegisterStyleFile(Page, "~/licensing/default/style.css", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Page, "~/js/jquery.js", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Page, "~/js/jquery.ak.js", True)
+        HelpersObnorelPublic.Scripts.RegisterFileHeader(Page, "~/js/json_parser.js", True)
+        HelpersObnorelPublic.Styles.RegisterStyleFile(Page, "~/licensing/default/style.css", True)
 
         Response.Headers.Add("melvarex_provisioning", "valid")
 
@@ -161,7 +161,7 @@ Partial Public Class licensing_default_license
         pResponseMethod_XMLLicense = pRequest.libParams.ParamValueIsTrue("\CompilerValue\License\ResponseMethod\XMLLicense")
         If pResponseMethod_XMLLicense Then
             'qt HTML_WebChannel
-            HelpersTerziusPublic.Scripts.RegisterFileHeader(Page, "~/js/qwebchannel.js", True)
+            HelpersObnorelPublic.Scripts.RegisterFileHeader(Page, "~/js/qwebchannel.js", True)
             Dim jsSB As New StringBuilder
             jsSB.AppendLine("if (typeof qt == 'undefined') {")
             jsSB.AppendLine("   alert('This version needs QT.WebChannelTransport');")
@@ -929,7 +929,7 @@ LoadLicense_TestLical:
             .AppendFormat(nl & "  $('#{0}').fadeOut();", div_loading_wrapper.ClientID)
         End With
 
-        Dim _jQueryAjax_ReRegisterPhone As StringBuilder = HelpersTerziusPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, "", success.ToString, headers.ToString, complete.ToString)
+        Dim _jQueryAjax_ReRegisterPhone As StringBuilder = HelpersObnorelPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, "", success.ToString, headers.ToString, complete.ToString)
         Return _jQueryAjax_ReRegisterPhone
 
     End Function
@@ -975,7 +975,7 @@ LoadLicense_TestLical:
             .AppendFormat(nl & "$('#{0}').AK_AjaxCheckOK( {{ html:check_message, addClass:check_class }} );", span_check.ClientID)
         End With
 
-        Dim _jQueryAjax_ActivateNewTrial As StringBuilder = HelpersTerziusPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, "", success.ToString, headers.ToString, "")
+        Dim _jQueryAjax_ActivateNewTrial As StringBuilder = HelpersObnorelPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, "", success.ToString, headers.ToString, "")
         Return _jQueryAjax_ActivateNewTrial
     End Function
 
@@ -1033,7 +1033,7 @@ LoadLicense_TestLical:
             .AppendFormat(nl & "$('#{0}').AK_AjaxCheckOK( {{ html:check_message, addClass:check_class }} );", span_check.ClientID)
         End With
 
-        Dim _jQueryAjax__jQueryAjax_RegisterPhone As StringBuilder = HelpersTerziusPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, form_data, success.ToString, headers.ToString, "")
+        Dim _jQueryAjax__jQueryAjax_RegisterPhone As StringBuilder = HelpersObnorelPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, form_data, success.ToString, headers.ToString, "")
         Return _jQueryAjax__jQueryAjax_RegisterPhone
     End Function
 
@@ -1080,7 +1080,7 @@ LoadLicense_TestLical:
             .AppendFormat(nl & "$('#{0}').AK_AjaxCheckOK( {{ html:check_message, addClass:check_class }} );", span_check.ClientID)
         End With
 
-        Dim _jQueryAjax__jQueryAjax_UnregisterPhone As StringBuilder = HelpersTerziusPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, form_data, success.ToString, headers.ToString, "")
+        Dim _jQueryAjax__jQueryAjax_UnregisterPhone As StringBuilder = HelpersObnorelPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, form_data, success.ToString, headers.ToString, "")
         Return _jQueryAjax__jQueryAjax_UnregisterPhone
     End Function
 
@@ -1126,7 +1126,7 @@ LoadLicense_TestLical:
             .AppendFormat(nl & "$('#{0}').AK_AjaxCheckOK( {{ html:check_message, addClass:check_class }} );", span_check.ClientID)
         End With
 
-        Dim _jQueryAjax_GenerateDemo As StringBuilder = HelpersTerziusPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, form_data, success.ToString, headers.ToString, "")
+        Dim _jQueryAjax_GenerateDemo As StringBuilder = HelpersObnorelPublic.jQuery.jQueryAjax(url, pJS_ajax_timeout, form_data, success.ToString, headers.ToString, "")
         Return _jQueryAjax_GenerateDemo
     End Function
 
