@@ -781,21 +781,21 @@ namespace Resources {
             }
         }
 
-        public static string license_pt_placetel_customerNumber {
+        public static string license_pt_eldatro_customerNumber {
             get {
-                return ResourceManager.GetString("license_pt_placetel_customerNumber", resourceCulture);
+                return ResourceManager.GetString("license_pt_eldatro_customerNumber", resourceCulture);
             }
         }
 
-        public static string license_pt_placetel_footer_buy {
+        public static string license_pt_eldatro_footer_buy {
             get {
-                return ResourceManager.GetString("license_pt_placetel_footer_buy", resourceCulture);
+                return ResourceManager.GetString("license_pt_eldatro_footer_buy", resourceCulture);
             }
         }
 
-        public static string license_pt_placetel_legend {
+        public static string license_pt_eldatro_legend {
             get {
-                return ResourceManager.GetString("license_pt_placetel_legend", resourceCulture);
+                return ResourceManager.GetString("license_pt_eldatro_legend", resourceCulture);
             }
         }
 
@@ -889,9 +889,9 @@ namespace Resources {
             }
         }
 
-        public static string license_td_placetel_cunr_hint {
+        public static string license_td_eldatro_cunr_hint {
             get {
-                return ResourceManager.GetString("license_td_placetel_cunr_hint", resourceCulture);
+                return ResourceManager.GetString("license_td_eldatro_cunr_hint", resourceCulture);
             }
         }
 
