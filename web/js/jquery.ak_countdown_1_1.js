@@ -1,0 +1,29 @@
+/* Trial countdown: init($element, cssClass, days, hours, minutes, seconds) takes each unit's label with {0} for its number. */
+var _fn_ak_countdown = (function () {
+    var $element, labels, date, timer;
+
+    function show() {
+        var s = Math.max(0, Math.floor((date - new Date()) / 1000));
+        var units = [Math.floor(s / 86400), Math.floor(s / 3600) % 24, Math.floor(s / 60) % 60, s % 60];
+        $element.html($.map(units, function (n, i) { return '<span>' + labels[i].replace('{0}', n) + '</span>'; }).join(' '));
+        return s;
+    }
+
+    return {
+        init: function ($el, cssClass, days, hours, minutes, seconds) {
+            $element = $el.addClass(cssClass);
+            labels = [days, hours, minutes, seconds];
+        },
+        /** The end, month 1 to 12 as the server writes it. */
+        set_date: function (year, month, day, hour, minute, second) {
+            date = new Date(year, month - 1, day, hour, minute, second);
+        },
+        /** Shows the time left once, without counting. */
+        show_init_date: show,
+        /** Shows the time left and counts it down each second until it runs out. */
+        start: function () {
+            clearInterval(timer);
+            if (show()) timer = setInterval(function () { if (!show()) clearInterval(timer); }, 1000);
+        }
+    };
+})();
