@@ -95,6 +95,15 @@ Namespace AutoprovLibs.v2017
             End Class
         End Class
 
+        ''' <summary>The query of a licence page's cloud request (requ, schemeguid, enabletraces, data), as SET_UriReplaced writes it.</summary>
+        Public Class Request
+            Public Property requ As String
+            Public Property SchemeGUID As String
+            Public Property EnableTraces As String
+            Public Property IsInternalRealod As String
+            Public Property Data As String
+        End Class
+
         Public Class Response_Autoconfig
             Public Class Autoconfig
                 Public Class Param
