@@ -131,4 +131,8 @@ Public Module Consts
         Public Shared TEMP_Counter As Integer = 0
     End Class
 
+    Public Enum CloudRequestTypes
+        WFTB_CP = 12051
+    End Enum
+
 End Module

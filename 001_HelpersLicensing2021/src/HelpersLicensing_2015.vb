@@ -429,7 +429,7 @@ Public Class HelpersLicensing_2015
         ''' Nothing and the next call fails. When there is no Description attribute, or the resource
         ''' lookup is empty or starts with "(NOT FOUND!)", the member name is used as the text.
         ''' </summary>
-        Public Shared Function GetEnumDescription(rm As Resources.ResourceManager,
+        Public Shared Function GetEnumDescription(rm As System.Resources.ResourceManager,
                                                   responseStatus As HelpersAutoprov.Enums.ResponseStatus) As String
             Dim enumStr As String = responseStatus.ToString()
             Dim fi As FieldInfo = responseStatus.GetType().GetField(responseStatus.ToString())
@@ -459,7 +459,7 @@ Public Class HelpersLicensing_2015
             Dim [error] = [Enum].GetName(GetType(HelpersAutoprov.Enums.ResponseStatus), responseStatus)
 
             [error] = Replace([error], "_", " ")
-            Dim rm As Resources.ResourceManager = HelpersAutoprov.Helpers.Resources.GetResourceManager(1033, lcid, "")
+            Dim rm As System.Resources.ResourceManager = HelpersAutoprov.Helpers.Resources.GetResourceManager(1033, lcid, "")
             [error] = HelpersObnorelPublic.Resources.GetString(rm, "license_ENUMSTR", "", responseStatus, False)
             ' No key buffer is passed, so the reply carries only the status and the localized
             ' error text.

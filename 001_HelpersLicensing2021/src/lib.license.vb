@@ -462,6 +462,15 @@ Public Class HelpersLicenseForm
         NotSet
         TfrmSettingsEditor
         TfrmLicenseSplash
+        IFRAME
+        SOFTPHONE
+        main
+        editor
+        LicenseSplash
+        SettingsEditor
+        first_setup
+        Autoprovisioning
+        SplashScreen
     End Enum
 
     Public Enum SoftphoneApiResponses
@@ -471,6 +480,23 @@ Public Class HelpersLicenseForm
         CloseWindow
         TerminatePhone
         ImportLicense
+        Ok
+        Started
+        Stopped
+        Restarted
+        StartPhone
+        SoftphoneSession
+        ValidateKey
+        KeepAlive
+        starting
+        logoff
+        demo_start
+        licensed
+        start
+        restart
+        terminate
+        error_wrongcredentials
+        error_frontidentity
     End Enum
 
     Public Class URLs
@@ -501,9 +527,8 @@ Public Class HelpersLicenseForm
 
 
     Public Shared Function CheckQueryString(lic As Lic, request As RequestUrlParams, div_footer As HtmlControls.HtmlGenericControl) As Boolean
-        ' rs keeps the enum's default value when no check fails. The function returns true only if
-        ' that value equals OK.
-        Dim rs As ResponseStatus
+        ' rs stays OK when no check fails, and the function then returns true.
+        Dim rs As ResponseStatus = ResponseStatus.OK
 
         ' Checks run in order and only the first failing one is reported.
         If Not lic.Licensing.Enabled Then

@@ -121,10 +121,10 @@ Public Class license_activate_new_trial
 
             If _useLiisseano Then
                 SET_UriReplaced(urlParams, _jLicKey.LicenseKey, _jLicKey.CustomerNumber)
-                Response.DoResponse(err_status, urlParams, _jLicKey, ActionType.RequestNewTrial, True, err_msg)
+                HelpersLicensing_2015.Response.DoResponse(err_status, urlParams, _jLicKey, ActionType.RequestNewTrial, True, err_msg)
             Else
                 Dim responseSoftKeyAndStatusOnly As Boolean = (urlParams.Window = ParentWindow.first_setup)
-                Response.DoResponse(err_status, softKey, urlParams.SessionID, responseSoftKeyAndStatusOnly, err_msg)
+                HelpersLicensing_2015.Response.DoResponse(err_status, softKey, urlParams.SessionID, responseSoftKeyAndStatusOnly, err_msg)
             End If
 
         Catch ex As Exception

@@ -61,7 +61,7 @@ Public Class license_unregister_phone
 
                     err_status = licAction.UnregisterPhone(jLicKey, p.LicID)
 
-                    Response.DoResponse(err_status, p, jLicKey, AutoprovLibs.v2017.Cloud.Response_Licensing.License.ActionType.UnregisterPhone, False, err_msg)
+                    HelpersLicensing_2015.Response.DoResponse(err_status, p, jLicKey, AutoprovLibs.v2017.Cloud.Response_Licensing.License.ActionType.UnregisterPhone, False, err_msg)
                 Else
                     Dim calranexConfig As New Calranex
                     Dim oScheme As Calranex.Scheme = calranexConfig.Schemes.Find(Function(x) x.GUID = p.scheme.GUID And x.SoftwareType = Calranex.SoftwareTypes.OneSip)
@@ -78,11 +78,11 @@ Public Class license_unregister_phone
                         err_status = licAction.UnregisterPhone(lickey, p.LicID, p.LicID_Left, p.PreviousLicID)
                     End If
 
-                    Response.DoResponse(err_status, softKey, p.SessionID, True, err_msg)
+                    HelpersLicensing_2015.Response.DoResponse(err_status, softKey, p.SessionID, True, err_msg)
                 End If
 
             Else
-                Response.DoResponse(err_status, p.LangCode)
+                HelpersLicensing_2015.Response.DoResponse(err_status, p.LangCode)
             End If
         Catch ex As Exception
             Dim exc As New Exception("Try/catch error on license_register_phone.ashx", ex)

@@ -33,7 +33,7 @@ Public Class form
         Dim names = Request.Form.AllKeys
 
         Dim ms As New IO.MemoryStream
-        Dim xws = New Xml.XmlWriterSettings
+        Dim xws = New System.Xml.XmlWriterSettings
         xws.Indent = True
         xws.Encoding = System.Text.Encoding.UTF8
         Dim xw = XmlWriter.Create(ms, xws)

@@ -1,4 +1,4 @@
-Partial Class license2
+Partial Class license
     Inherits System.Web.UI.Page
 
     ''' <summary>
@@ -44,7 +44,6 @@ Partial Class license2
     Protected WithEvents td_btn_terminate As Global.System.Web.UI.HtmlControls.HtmlTableCell
     Protected WithEvents td_btn_start As Global.System.Web.UI.HtmlControls.HtmlTableCell
     Protected WithEvents div_footer As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents form1 As Global.System.Web.UI.HtmlControls.HtmlForm
 
     ''' <summary>
     ''' This is a hard cast that throws if the context profile is of another type.

@@ -449,10 +449,10 @@ Partial Public Class licenseRequest
             Exit Sub
         End If
 
-        Dim xmldoc As Xml.XmlDocument = XmlBuilder.XmlInitXmlDoc("NinjaAutoprov")
+        Dim xmldoc As System.Xml.XmlDocument = XmlBuilder.XmlInitXmlDoc("NinjaAutoprov")
         ' Index 1 is taken as the root element, so node 0 from XmlInitXmlDoc must be the
         ' declaration.
-        Dim xmlnode_LicenseKey As Xml.XmlNode = XmlBuilder.XmlAppendNode(xmldoc, xmldoc.ChildNodes(1), "LicenseKeys", "")
+        Dim xmlnode_LicenseKey As System.Xml.XmlNode = XmlBuilder.XmlAppendNode(xmldoc, xmldoc.ChildNodes(1), "LicenseKeys", "")
 
         ' Local server time as 14 digits, with no time zone.
         XmlBuilder.XmlAppendNode(xmldoc, xmlnode_LicenseKey, "TimeStamp", Format(Now(), "yyyyMMddHHmmss"))
@@ -515,7 +515,7 @@ Partial Public Class licenseRequest
         If (IsNothing(retObj.Exception) = False) Then
             ' The Exception node is added only when a code other than NotSet is set.
             If (retObj.Exception.ExceptionCode <> v2.Structures.License.ExceptionCode.NotSet) Then
-                Dim ExceptionNode As Xml.XmlNode = XmlBuilder.XmlAppendNode(xmldoc, xmlnode_LicenseKey, "Exception", "")
+                Dim ExceptionNode As System.Xml.XmlNode = XmlBuilder.XmlAppendNode(xmldoc, xmlnode_LicenseKey, "Exception", "")
 
                 XmlBuilder.XmlAppendNode(xmldoc, ExceptionNode, "ExceptionCode", retObj.Exception.ExceptionCode)
                 XmlBuilder.XmlAppendNode(xmldoc, ExceptionNode, "ExceptionString", retObj.Exception.ExceptionString)
@@ -534,7 +534,7 @@ Partial Public Class licenseRequest
     End Sub
 
     Private Sub ResponseXML(ByVal QS As QueryString)
-        Dim xmldoc As Xml.XmlDocument = XmlBuilder.XmlInitXmlDoc("NinjaAutoprov")
+        Dim xmldoc As System.Xml.XmlDocument = XmlBuilder.XmlInitXmlDoc("NinjaAutoprov")
 
         ' The enum value is the default code; a remote error may replace it below.
         Dim errorCode As Integer = QS.QueryStringError
@@ -568,7 +568,7 @@ Partial Public Class licenseRequest
             errorString = Replace(errorString, "_", " ")
         End If
 
-        Dim xmlnode_Errors As Xml.XmlNode = XmlBuilder.XmlAppendNode(xmldoc, xmldoc.ChildNodes(1), "Errors", "")
+        Dim xmlnode_Errors As System.Xml.XmlNode = XmlBuilder.XmlAppendNode(xmldoc, xmldoc.ChildNodes(1), "Errors", "")
 
         XmlBuilder.XmlAppendNode(xmldoc, xmlnode_Errors, "TimeStamp", Format(Now(), "yyyyMMddHHmmss"))
         XmlBuilder.XmlAppendNode(xmldoc, xmlnode_Errors, "RequestType", [Enum].GetName(GetType(ServiceRequestType), QS.RequestType))

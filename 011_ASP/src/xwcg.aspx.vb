@@ -1,6 +1,5 @@
 Imports Autoprov = AutoprovLibs.v2
 Imports AutoprovConsts
-Imports HelpersAutoprov = HelpersAutoprov
 Imports HelpersObnorelPublic
 Imports System.Text
 Imports System.Web.Configuration

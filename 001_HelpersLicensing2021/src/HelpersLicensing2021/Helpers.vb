@@ -296,7 +296,7 @@ Namespace HelpersAutoprov
             ''' scheme "s1" tries "Resources.res_1031_s1" first and "Resources.res_1031" third. An
             ''' empty schemeGUID still adds "_", giving "Resources.res_1031_".
             ''' </summary>
-            Public Shared Function GetResourceManager(defaultLCID As Integer, LCID As Integer, schemeGUID As String) As ResourceManager
+            Public Shared Function GetResourceManager(defaultLCID As Integer, LCID As Integer, Optional schemeGUID As String = "") As ResourceManager
                 Dim rmName = String.Format("Resources.res_{0}{1}", LCID, "_" & schemeGUID)
                 Dim rmName_default = String.Format("Resources.res_{0}{1}", defaultLCID, "_" & schemeGUID)
                 Dim rmName_notScheme = String.Format("Resources.res_{0}{1}", LCID, "")
@@ -449,7 +449,7 @@ Namespace HelpersAutoprov
             ''' </summary>
             Public Shared Function GetValue(fieldId As FieldID) As String
                 Dim fieldValue As String = ""
-                Dim serializer = New Xml.Serialization.XmlSerializer(GetType(List(Of [field])), New Xml.Serialization.XmlRootAttribute("NinjaAutoprov"))
+                Dim serializer = New System.Xml.Serialization.XmlSerializer(GetType(List(Of [field])), New System.Xml.Serialization.XmlRootAttribute("NinjaAutoprov"))
                 Dim reader = New IO.StreamReader(GetXmlPath())
                 Dim lstFields As List(Of [field])
                 lstFields = serializer.Deserialize(reader)

@@ -620,8 +620,8 @@ Namespace ASP
 
         Private Function Build_td_placetel_cunr_hint() As HtmlTableCell
             Dim element As New HtmlTableCell("td")
-            td_placetel_cunr_hint = element
-            element.ID = "td_placetel_cunr_hint"
+            td_eldatro_cunr_hint = element
+            element.ID = "td_eldatro_cunr_hint"
             DirectCast(element, IAttributeAccessor).SetAttribute("class", "td_placetel_cunr_hint")
             element.ColSpan = 2
             Return element
@@ -629,8 +629,8 @@ Namespace ASP
 
         Private Function Build_tr_placetel_cunr_hint() As HtmlTableRow
             Dim element As New HtmlTableRow()
-            tr_placetel_cunr_hint = element
-            element.ID = "tr_placetel_cunr_hint"
+            tr_eldatro_cunr_hint = element
+            element.ID = "tr_eldatro_cunr_hint"
             element.Cells.Add(Build_td_placetel_cunr_hint())
             Return element
         End Function

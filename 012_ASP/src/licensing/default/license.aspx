@@ -124,7 +124,7 @@
                         <td></td>
                         <td><div id="div_page_license_form_activate" runat="server" class="div_button div_activate"></div></td>
                     </tr>
-                    <tr id="tr_placetel_cunr_hint" runat="server"><td id="td_placetel_cunr_hint" runat="server" class="td_placetel_cunr_hint" colspan="2"></td></tr>
+                    <tr id="tr_eldatro_cunr_hint" runat="server"><td id="td_eldatro_cunr_hint" runat="server" class="td_placetel_cunr_hint" colspan="2"></td></tr>
                 </table>
             </div>
         </div>

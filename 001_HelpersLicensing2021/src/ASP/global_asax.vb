@@ -1,0 +1,7 @@
+Namespace ASP
+
+    <System.Runtime.CompilerServices.CompilerGlobalScope()>
+    Public Class global_asax
+        Inherits Global.Global_asax
+    End Class
+End Namespace
