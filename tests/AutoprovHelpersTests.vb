@@ -2,6 +2,7 @@ Imports Xunit
 Imports AutoprovConsts
 Imports HelpersAutoprov
 
+<Collection("site")>
 Public Class AutoprovHelpersTests
     <Fact>
     Public Sub EncryptString_RoundTripsWithItsKey()

@@ -3,6 +3,7 @@ Imports AutoprovLibs.v1
 Imports Xunit
 Imports Status = HelpersAutoprov.Enums.ResponseStatus
 
+<Collection("site")>
 Public Class AutoprovLibsTests
 
     Private Shared ReadOnly Autoprov As New KeysLicense.Autoprovisioning

@@ -5,6 +5,7 @@ Imports System.Web
 Imports HelpersObnorelPublic
 Imports Xunit
 
+<Collection("site")>
 Public Class HelpersObnorelPublicTests
 
     <Fact>
@@ -63,7 +64,7 @@ Public Class HelpersObnorelPublicTests
     <Fact>
     Public Sub ResponseJSonObject_ReplacesTheResponseWithTheObjectAsJson()
         Dim output As New StringWriter
-        HttpContext.Current = New HttpContext(New HttpRequest("", "http://localhost/licensing/handlers/license_register_phone.ashx", ""), New HttpResponse(output))
+        HttpContext.Current = New HttpContext(New HttpRequest("", "http://localhost/license_register_phone.ashx", ""), New HttpResponse(output))
         Try
             json.ResponseJSonObject(New With {.ResponseStatus = 9001, .Error = "", .LicenseKey = "a""b"})
             Assert.Equal("{""ResponseStatus"":9001,""Error"":"""",""LicenseKey"":""a\""b""}", output.ToString())

@@ -6,11 +6,17 @@ Imports HelpersObnorelPublic
 Imports Xunit
 
 ''' <summary>Part 001: the request rules of the licence pages, key formatting, and the key and log rows of Queries2.</summary>
+<Collection("site")>
 Public Class Part001Tests
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        HttpContext.Current = Nothing
+    End Sub
 
     ''' <summary>A GET of the licence page with this query as the current request.</summary>
     Private Shared Function NewRequest(query As String) As HttpRequest
-        Dim request As New HttpRequest("", "http://localhost/licensing/default/license.aspx?" & query, query)
+        Dim request As New HttpRequest("", "http://localhost/license.aspx?" & query, query)
         HttpContext.Current = New HttpContext(request, New HttpResponse(TextWriter.Null))
         Return request
     End Function

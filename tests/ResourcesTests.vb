@@ -1,5 +1,6 @@
 Imports Xunit
 
+<Collection("site")>
 Public Class ResourcesTests
     ''' <summary>A scheme set, the fallback of an unknown scheme to the main set, other languages, and the English classic set that other languages fall back to.</summary>
     <Theory>
