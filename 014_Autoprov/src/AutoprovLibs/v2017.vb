@@ -116,15 +116,16 @@ Namespace AutoprovLibs.v2017
 
         Public Class Response_Licensing
             Public Class License
+                ''' <summary>The action answered; the handlers' names of an action are the registration or unregistration it does.</summary>
                 Public Enum ActionType
                     NotSet = 0
                     Registration
                     Unregistration
                     CheckLicense
-                    RequestNewTrial
-                    register
-                    UnregisterPhone
-                    unregister_remote
+                    RequestNewTrial = Registration
+                    register = Registration
+                    UnregisterPhone = Unregistration
+                    unregister_remote = Unregistration
                 End Enum
                 Public Property BrandID As Integer
                 Public Property SchemeGUID As String
