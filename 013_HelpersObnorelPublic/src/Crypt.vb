@@ -31,9 +31,9 @@ Namespace HelpersObnorelPublic.Crypt
         Private ReadOnly enc As Encoding
 
         Public Sub New(key As String, iv As String, keySize As Integer, mode As CipherMode, enc As Encoding)
-            Me.key = enc.GetBytes(key)
+            Me.key = enc.GetBytes(If(key, ""))
             Array.Resize(Me.key, keySize \ 8)
-            Me.iv = enc.GetBytes(iv)
+            Me.iv = enc.GetBytes(If(iv, ""))
             Array.Resize(Me.iv, 16)
             Me.mode = mode
             Me.enc = enc
