@@ -14,12 +14,12 @@ Public Class Global_asax
     End Sub
 
     Sub Application_BeginRequest(sender As Object, e As EventArgs)
-        Select Case VirtualPathUtility.GetFileName(Request.AppRelativeCurrentExecutionFilePath).ToLowerInvariant()
-            Case "poll.aspx", "poll2.aspx" : Global_pages.Poll.ResponsePage()
-            Case "message.aspx" : Global_pages.Message.ResponsePage()
-            Case "phonecall.aspx" : Global_pages.PhoneCall.ResponsePage()
-            Case "quickvalidation.aspx" : global_quickvalidation.ResponsePage()
-            Case "webphoneapi.aspx" : Global_WebPhoneAPI.Handler.HandleRequest()
+        Select Case Request.AppRelativeCurrentExecutionFilePath.ToLowerInvariant()
+            Case "~/poll.aspx", "~/poll2.aspx" : Global_pages.Poll.ResponsePage()
+            Case "~/message.aspx" : Global_pages.Message.ResponsePage()
+            Case "~/phonecall.aspx" : Global_pages.PhoneCall.ResponsePage()
+            Case "~/quickvalidation.aspx" : global_quickvalidation.ResponsePage()
+            Case "~/webphoneapi.aspx" : Global_WebPhoneAPI.Handler.HandleRequest()
             Case Else : Return
         End Select
         CompleteRequest()
