@@ -451,6 +451,22 @@ Public Class HelpersLicensing_2015
                                     enumStr)
             Return enumStr
         End Function
+
+        ''' <summary>Script: the description of every ResponseStatus code and getResponseStatusString(index) that looks one up.</summary>
+        Public Shared Function ResponseStatusScript(rm As System.Resources.ResourceManager) As String
+            Dim js As New Text.StringBuilder
+            js.AppendLine("var enumResponseStatus = [];")
+            For Each code As Integer In [Enum].GetValues(GetType(HelpersAutoprov.Enums.ResponseStatus))
+                js.AppendFormat("enumResponseStatus.push( {{ index:{0}, desc:'{1}' }} );", code, GetEnumDescription(rm, CType(code, HelpersAutoprov.Enums.ResponseStatus)))
+                js.AppendLine()
+            Next
+            js.AppendLine("function getResponseStatusString(index){")
+            js.AppendLine(" var result = $.grep(enumResponseStatus, function(e){ return e.index == index });")
+            js.AppendLine(" if (result.length == 0) return 'No description found for ResponseStatus index ' + index;")
+            js.AppendLine(" else return result[0].desc;")
+            js.AppendLine("}")
+            Return js.ToString
+        End Function
     End Class
 
     Public Class Response

@@ -673,6 +673,7 @@ Public Class licensing_calranex_v2_license_TfrmLicenseSplash
 
         End If
 
+        sbJs.Append(HelpersLicensing_2015.PageTools.ResponseStatusScript(pRM))
         'check for pLic value
         sbJs.AppendLine("function fnPhoneLicCheck(lir) {")
         sbJs.AppendFormat("   if (!lir || lir=={0}) {{", 0)

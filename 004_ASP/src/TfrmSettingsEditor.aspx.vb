@@ -413,16 +413,7 @@ Partial Public Class licensing_calranex_v2_license_TfrmSettingsEditor
 			Page.ClientScript.RegisterClientScriptBlock(Me.GetType, "js_licensing_trial_countdown", js_countdown.ToString, True)
 		End If
 
-		js.AppendLine("var enumResponseStatus = [];")
-		For Each code As Integer In [Enum].GetValues(GetType(HelpersAutoprov.Enums.ResponseStatus))
-			js.AppendFormat("enumResponseStatus.push( {{ index:{0}, desc:'{1}' }} );", code, GetEnumDescription(pRM, CType(code, HelpersAutoprov.Enums.ResponseStatus)))
-			js.AppendLine()
-		Next
-		js.AppendLine("function getResponseStatusString(index){")
-		js.AppendLine(" var result = $.grep(enumResponseStatus, function(e){ return e.index == index });")
-		js.AppendLine(" if (result.length == 0) return 'No description found for ResponseStatus index ' + index;")
-		js.AppendLine(" else return result[0].desc;")
-		js.AppendLine("}")
+		js.Append(ResponseStatusScript(pRM))
 
 
 		js.AppendLine("function fnPhoneLicCheck(lir) {")
