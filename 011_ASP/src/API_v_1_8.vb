@@ -265,8 +265,6 @@ Friend Class API_v_1_8
         Dim phoneID As String = request.QueryString("licid")
         Dim lanIP As String = ""
 
-        If IsAllowedToUseThisService(licenseCode, True, "", False) = False Then Exit Sub
-
         If Not String.IsNullOrEmpty(lic) And Not String.IsNullOrEmpty(sessionID) Then
             lic = Replace(lic, " ", "+")
             Dim decryptedLic As String = HelpersNinjaTools.DecryptString(lic, sessionID)
@@ -288,6 +286,7 @@ Friend Class API_v_1_8
         End If
 
         licenseCode = JugglerLicenser.GetClearCode(licenseCode)
+        If IsAllowedToUseThisService(licenseCode, True, "", False) = False Then Exit Sub
         Dim isDone As Boolean = Queries2.NinjaLicensing.UnregisterPhone(licenseCode, phoneID, lanIP)
 
         If isDone Then

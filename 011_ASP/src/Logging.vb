@@ -18,7 +18,7 @@ Friend Class Logging
                 theLogDate = Today()
             End If
             Dim reportOutput As String
-            Dim di As New DirectoryInfo(Path.Combine("C:\NinjaAutoprovAppData\", "logs"))
+            Dim di As New DirectoryInfo(Path.Combine(HttpRuntime.AppDomainAppPath, g_WC_LOG_REQUESTS_FILE_PATH))
             For Each fiLogFile As FileInfo In di.GetFiles(String.Format("{0:yyyyMMdd}_{1}*.log", theLogDate, CInt(theLogType)), SearchOption.AllDirectories)
                 reportOutput = ""
                 Using sr As StreamReader = New StreamReader(fiLogFile.FullName)

@@ -68,20 +68,24 @@ Friend Class PhoneLicensing
                     '*****************************************************
                     '* LICENSE REQUESTS
                     '*****************************************************
-                    If requestType = HelpersAutoprov.Enums.ServiceRequestType.CreateLicense Then
+                    If requestType = HelpersAutoprov.Enums.ServiceRequestType.CreateLicense OrElse requestType = HelpersAutoprov.Enums.ServiceRequestType.request_new_key Then
                         response = Queries2.ShopLicenses.RequestLicense(useInternRequest,
                                                                        customerGUID, schemeGUID, legacySession,
                                                                        brandID, InvoiceNumber, CustomerNumber, Quantity,
                                                                        1,
                                                                        shopFirstname, shopLastname, shopCompany,
                                                                        False, False, IsTest)
-                    ElseIf requestType = HelpersAutoprov.Enums.ServiceRequestType.UpdateLicense Then
+                    ElseIf requestType = HelpersAutoprov.Enums.ServiceRequestType.UpdateLicense OrElse requestType = HelpersAutoprov.Enums.ServiceRequestType.update_key Then
                         response = Queries2.ShopLicenses.UpdateLicense(useInternRequest,
                                                                       customerGUID, schemeGUID, CustomerNumber, InvoiceNumber, licenseKey, Quantity)
 
-                    ElseIf requestType = HelpersAutoprov.Enums.ServiceRequestType.DeleteLicense Then
+                    ElseIf requestType = HelpersAutoprov.Enums.ServiceRequestType.DeleteLicense OrElse requestType = HelpersAutoprov.Enums.ServiceRequestType.delete_key Then
                         response = Queries2.ShopLicenses.RemoveLicense(useInternRequest,
                                                                       customerGUID, schemeGUID, CustomerNumber, InvoiceNumber, licenseKey)
+                    ElseIf requestType = HelpersAutoprov.Enums.ServiceRequestType.termination_key Then
+                        response = Queries2.ShopLicenses.TerminateLicense(useInternRequest, customerGUID, schemeGUID, licenseKey, GetDataFieldValue(DT, "DateOfTermination", GetType(DateTime)))
+                    ElseIf requestType = HelpersAutoprov.Enums.ServiceRequestType.cancel_termination_key Then
+                        response = Queries2.ShopLicenses.CancelTermination(useInternRequest, customerGUID, schemeGUID, licenseKey)
 
 
                     ElseIf requestType = Enums.ServiceRequestType.GetShopCustomerLicenses Then

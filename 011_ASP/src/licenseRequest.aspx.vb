@@ -340,7 +340,7 @@ Partial Public Class licenseRequest
         ' same AES key from it plus the fixed suffix. The request body and the response are both
         ' encrypted with that key, so changing either part breaks decryption on one side.
         Dim aesSessionIdInternal = Common.GetRandomString(12, RamdomType.AlphaNumeric)
-        Const aesSaltKey_Test As String = "<AES_SALT_KEY>"
+        Const aesSaltKey_Test As String = "LICENSING_SESSION_KEY_PLACEHOLDER"
 
         aesSaltKey = aesSessionIdInternal & aesSaltKey_Test
 
@@ -419,6 +419,7 @@ Partial Public Class licenseRequest
             .Columns.Add(New DataColumn("CustomerNumber", GetType(String)))
             .Columns.Add(New DataColumn("Quantity", GetType(Integer)))
             .Columns.Add(New DataColumn("IsTest", GetType(Integer)))
+            .Columns.Add(New DataColumn("DateOfTermination", GetType(Date)))
         End With
 
         Dim outDataRow As DataRow = requestTable.NewRow
@@ -435,6 +436,7 @@ Partial Public Class licenseRequest
         outDataRow("CustomerNumber") = QS.CustomerNumber
         outDataRow("Quantity") = QS.Quantity
         outDataRow("IsTest") = IIf(QS.IsTestRequest, 1, 0)
+        outDataRow("DateOfTermination") = QS.DateOfTermination
 
         requestTable.Rows.Add(outDataRow)
         requestDataset.Tables.Add(requestTable)

@@ -44,9 +44,6 @@ Namespace ASP
             MyBase.FrameworkInitialize()
             __BuildControlTree(Me)
             AddWrappedFileDependencies(__fileDependencies)
-            ' Request validation is off for this page, so posted markup reaches its handlers
-            ' without an HttpRequestValidationException.
-            Me.ValidateRequestMode = System.Web.UI.ValidateRequestMode.Disabled
         End Sub
 
         <System.Diagnostics.DebuggerNonUserCode>
