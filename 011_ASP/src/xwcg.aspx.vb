@@ -70,7 +70,7 @@ Partial Public Class xwcg
     dbNotAccessible = 1
   End Enum
 
-  Private Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs)
+  Private Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
 
     Try
       Response.Cache.SetCacheability(System.Web.HttpCacheability.NoCache)
