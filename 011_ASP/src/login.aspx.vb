@@ -107,7 +107,7 @@ Public Class login
 
         lbl_Alert.Text = ""
 
-        Dim dataRowAccount As DataRow = Nothing
+        Dim dataRowAccount As DataRow = Queries2.XWCG.getAccount(username, password)
 
         ' Only a found account row leads to the credentials page; otherwise the form is shown
         ' again with an alert.

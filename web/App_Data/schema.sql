@@ -46,6 +46,10 @@ CREATE TABLE NinjaAccounts (
   Description VARCHAR(255) DEFAULT '',
   IntUsername VARCHAR(255) DEFAULT '',
   IntPassword VARCHAR(255) DEFAULT '',
+  Username VARCHAR(255) DEFAULT '',
+  DisplayName VARCHAR(255) DEFAULT '',
+  AuthUsername VARCHAR(255) DEFAULT '',
+  Password VARCHAR(255) DEFAULT '',
   CostUnit VARCHAR(255) DEFAULT '',
   PcInfo VARCHAR(255) DEFAULT '',
   pollIndex INT DEFAULT 0
