@@ -7,7 +7,7 @@ Public Class dev_dev_RequestFromObnorel
     ''' <summary>
     ''' {0} is the session id and {1} is the request type as an integer.
     ''' </summary>
-    Const pServiceURL As String = "http://localhost/Obnorel2016/ObnorelAdmin/?sessionid={0}&requ_type={1}"
+    ReadOnly pServiceURL As String = System.Configuration.ConfigurationManager.AppSettings("OBNOREL_ADMIN_URL")
 
     Const pCustomerGUID As String = "7fec1696b10d4e4391bb32060342e503"
     Const pInvoiceGUID As String = "ffc1834ef0174e3ba23576244723d54a"

@@ -16,7 +16,7 @@ Public Class dev_dev_sync
         ' The application variable must hold a Lic, because its salt key is used below. If it is
         ' Nothing, reading saltKey throws.
         Dim LicenseServer As AutoprovLibs.ServerLicense.Lic = CType(Application("AppVarName_License"), AutoprovLibs.ServerLicense.Lic)
-        Dim SynchronizationDataFilePath As String = "C:\NinjaAutoprovAppData\logs\sync_phone_licenses\29aa_20210129_112836.bin"
+        Dim SynchronizationDataFilePath As String = Server.MapPath("~/" & g_WC_LOG_REQUESTS_FILE_PATH & "sync_phone_licenses/29aa_20210129_112836.bin")
 
         Dim dataFromAutoprov As Byte() = HelpersObnorelPublic.InOut.FileToByteArray("", SynchronizationDataFilePath)
         ' The file must be read back with the same salt key this license server used.

@@ -30,8 +30,8 @@ Public Class dev_dev_syncOneLicense
             autoprovURL = LicenseServer.PrimaryServers(0).AutoprovURL
         End If
 
-        ' This replaces whatever URL was chosen above, so the request always goes to this address.
-        autoprovURL = "http://192.168.2.172/Autoprov2016/interface/"
+        ' This replaces whatever URL was chosen above, so the request always goes to the peer that SYNC_SERVER_URL names.
+        autoprovURL = System.Configuration.ConfigurationManager.AppSettings("SYNC_SERVER_URL")
 
         ' Under binary comparison, any non-empty string is greater than "". An empty or Nothing
         ' URL skips the request.

@@ -73,7 +73,7 @@ Partial Public Class dev_xmlAccountsImporter_sendAccounts
                 Dim xmlSipAccount As XmlNode = XML.XmlBuilder.XmlAppendNode(d, xmlSipAccounts, "SipAccount", _attrListSipAccount, "")
             Next
         Next
-        d.Save(String.Format("C:\NinjaAutoprovAppData\data_{0:yyyyMMdd_HHmmss}_{1}.xml", Now, agentsCount))
+        d.Save(Server.MapPath(String.Format("~/{0}data_{1:yyyyMMdd_HHmmss}_{2}.xml", System.Configuration.ConfigurationManager.AppSettings("LOG_REQUESTS_FILE_PATH"), Now, agentsCount)))
     End Sub
     Private Sub CreateSet_Tree(agentsCount As Integer)
         Dim ff As IList(Of dbFirstname) = HelpersObnorelPublic.Data.DataTableToList(Of dbFirstname)(HelpersObnorelPublic.SQL2.SELECT_FROM_TABLE("_temp_first", "", ""))
@@ -122,7 +122,7 @@ Partial Public Class dev_xmlAccountsImporter_sendAccounts
                 XML.XmlBuilder.XmlAppendNode(d, xmlSipAccount, "Password", String.Format("<![CDATA[{0}]]>", _sipPassword))
             Next
         Next
-        d.Save(String.Format("C:\NinjaAutoprovAppData\data_{0:yyyyMMdd_HHmmss}_{1}.xml", Now, agentsCount))
+        d.Save(Server.MapPath(String.Format("~/{0}data_{1:yyyyMMdd_HHmmss}_{2}.xml", System.Configuration.ConfigurationManager.AppSettings("LOG_REQUESTS_FILE_PATH"), Now, agentsCount)))
     End Sub
     Private Sub dev_xmlAccountsImporter_sendAccounts_Init(sender As Object, e As EventArgs) Handles Me.Init
 

@@ -8,6 +8,7 @@ Namespace AutoprovLibs.v2.Structures
             Percustomer = 1
         End Enum
 
+        <Serializable>
         Public Class ninja_keys_license_codes
             Public Property GUID As String
             Public Property CustomerGUID As String
@@ -35,6 +36,7 @@ Namespace AutoprovLibs.v2.Structures
             Public Property Company As String
         End Class
 
+        <Serializable>
         Public Class ninja_keys_license_codes_phoneids
             Public Property GUID As String
             Public Property LicenseKey As String
@@ -46,6 +48,7 @@ Namespace AutoprovLibs.v2.Structures
             Public Property WinUser As String
         End Class
 
+        <Serializable>
         Public Class ninja_keys_license_codes_params
             Public Property GUID As String
             Public Property LicenseKey As String
@@ -215,6 +218,7 @@ Namespace AutoprovLibs.v2.Structures
     End Class
 
     Public Class Sync
+        <Serializable>
         Public Class SyncResponse
             Public Property LicenseCodes As New List(Of DB.ninja_keys_license_codes)
             Public Property LicenseCodesParams As New List(Of DB.ninja_keys_license_codes_params)
