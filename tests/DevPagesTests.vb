@@ -87,6 +87,8 @@ Public Class DevPagesTests
 
         Dim page = Click("dev/xmlAccountsImporter/sendAccounts.aspx", "btn_send", Text.Encoding.UTF8.GetBytes(xml.OuterXml))
         Assert.Equal(200, page.Status)
-        Assert.Contains("&lt;XmlAccountsImporter_Response", page.Body)
+        Assert.Matches("&lt;XmlAccountsImporter_Response [^<]*&lt;Exceptions /&gt;", page.Body)
+        Dim agentGuids = agents.Cast(Of Xml.XmlNode).Select(Function(a) CObj(a.SelectSingleNode("CRMAgentGUID").InnerText)).ToArray()
+        Assert.Equal(3, CInt(TestSite.RunSql("SELECT COUNT(*) FROM NinjaAccounts WHERE GUID IN (@p0, @p1, @p2)", agentGuids)))
     End Sub
 End Class

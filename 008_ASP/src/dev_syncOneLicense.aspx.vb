@@ -55,7 +55,7 @@ Public Class dev_dev_syncOneLicense
 
             HelpersObnorelPublic.HTTP.RequestPostFromURL(serviceURL, requestData, 3, responseData, statusCode, requestException)
 
-            Dim serviceResponse As AutoprovSharedLibs.Structures.ObnorelAdmin.Response.ResponseEnableP2PEncryption = HelpersObnorelPublic.Data.DeserializeObject(Of AutoprovSharedLibs.Structures.ObnorelAdmin.Response.ResponseEnableP2PEncryption)(responseData, True, requestGUID)
+            Dim serviceResponse As AutoprovSharedLibs.Structures.Response.LicenseCodeSet = HelpersObnorelPublic.Data.DeserializeObject(Of AutoprovSharedLibs.Structures.Response.LicenseCodeSet)(responseData, True, requestGUID)
 
             Dim debugStop As String = ""
         End If
