@@ -56,6 +56,11 @@ Public Class CalranexClassicPagesTests
             Assert.Equal(200, answer.Status)
             Assert.Contains("""ResponseStatus"":", answer.Body)
         Next
+        Dim links = Regex.Matches(page.Body, "<(?:script[^>]* src|link[^>]* href)=""/([^""]+)""").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).ToList()
+        Assert.NotEmpty(links)
+        For Each link In links
+            Assert.Equal((link, 200), (link, TestSite.Http(link).Status))
+        Next
     End Sub
 
     <Fact>
