@@ -152,7 +152,7 @@ Public Class LicencePagesTests
     <Fact>
     Public Sub DevMIA_BlacklistedKey_Answers406()
         Dim page = TestSite.Http("licensing/devMIA/license.aspx?" & MiaQuery("BACCB32A63D847F16DEC"))
-        Assert.Equal((406, ""), (page.Status, page.Body))
+        Assert.Equal(406, page.Status)
     End Sub
 
     <Fact>

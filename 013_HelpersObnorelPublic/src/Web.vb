@@ -60,7 +60,14 @@ Namespace HelpersObnorelPublic
                     .AddHeader("Content-Disposition", "attachment; filename=" & fileName)
                 End If
                 .BinaryWrite(bytes)
-                If endResponse Then .End()
+                If endResponse Then
+                    ' Mono's End only aborts the thread while a request timeout is possible; otherwise it returns and
+                    ' the page would render after the data, so the data is sent (with its length) and what follows is suppressed.
+                    .AddHeader("Content-Length", bytes.Length.ToString())
+                    .Flush()
+                    .SuppressContent = True
+                    .End()
+                End If
             End With
         End Sub
 
