@@ -12,9 +12,11 @@ Public Class AutoprovHelpersTests
     End Sub
 
     <Fact>
-    Public Sub DecryptString_RefusesAnotherKey()
+    Public Sub DecryptString_AnswersEmptyForTextItCannotDecrypt()
         Dim cipher As String = HelpersNinjaTools.EncryptString("secret", "session-1")
-        Assert.Throws(Of Security.Cryptography.CryptographicException)(Function() HelpersNinjaTools.DecryptString(cipher, "session-2"))
+        Assert.Equal("", HelpersNinjaTools.DecryptString(cipher, "session-2"))
+        Assert.Equal("", HelpersNinjaTools.DecryptString("PC-1", "session-1"))
+        Assert.Equal("", HelpersNinjaTools.DecryptString(cipher.Substring(0, 40), "session-1"))
     End Sub
 
     <Theory>

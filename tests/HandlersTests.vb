@@ -169,6 +169,8 @@ Public Class HandlersTests
         Assert.Equal(HelpersAutoprov.Enums.ResponseStatus.GetDALMETROLicense__Success_LicensePhone_Key, status(key, "MOB2-A"))
         Assert.Equal(HelpersAutoprov.Enums.ResponseStatus.LICID__UnknowPhoneLICID, status(key, "MOB2-B"))
         Assert.Equal(HelpersAutoprov.Enums.ResponseStatus.LicenseKey__Invalid, status("0000" & key.Substring(4), "MOB2-A"))
+        ' An aid not encrypted with the session id counts as no key.
+        Assert.Equal(HelpersAutoprov.Enums.ResponseStatus.LicenseKey__Invalid, CallHandler("license_dalmetro_get_status", scheme, "MOB2-A", query:="&aid=PLAIN").ResponseStatus)
         RunSql("UPDATE ninja_keys_license_codes SET IsActive=0 WHERE LicenseKey=@p0", key)
         Assert.Equal(HelpersAutoprov.Enums.ResponseStatus.LicenseKey__Inactive, status(key, "MOB2-A"))
     End Sub

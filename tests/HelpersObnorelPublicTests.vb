@@ -57,8 +57,8 @@ Public Class HelpersObnorelPublicTests
         Assert.Equal("PLAINTEXT-KEY-4711", CStr(back.Tables("Data").Rows(0)("LicenseKey")))
         Assert.Equal(3, CInt(back.Tables("Data").Rows(0)("Quantity")))
 
-        Assert.Null(Data.DeserializeDataset(bytes, False, "other-key"))
-        Assert.Null(Data.DeserializeDataset(Data.SerializeDataset(ds, True, "session-key"), True, "other-key"))
+        Assert.Empty(Data.DeserializeDataset(bytes, False, "other-key").Tables)
+        Assert.Empty(Data.DeserializeDataset(Data.SerializeDataset(ds, True, "session-key"), True, "other-key").Tables)
     End Sub
 
     <Fact>

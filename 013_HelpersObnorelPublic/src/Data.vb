@@ -81,9 +81,9 @@ Namespace HelpersObnorelPublic
             Return Pack(ds, compress, key)
         End Function
 
-        ''' <summary>The data set packed by SerializeDataset, Nothing when data doesn't unpack under key.</summary>
+        ''' <summary>The data set packed by SerializeDataset, an empty one when data doesn't unpack under key.</summary>
         Public Shared Function DeserializeDataset(data As Byte(), compress As Boolean, key As String) As DataSet
-            Return TryCast(Unpack(data, compress, key, ""), DataSet)
+            Return If(TryCast(Unpack(data, compress, key, ""), DataSet), New DataSet)
         End Function
 
         Private Shared Function Pack(obj As Object, compress As Boolean, key As String) As Byte()

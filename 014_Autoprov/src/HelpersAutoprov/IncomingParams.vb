@@ -33,13 +33,7 @@ Namespace HelpersAutoprov.IncomingParams
             Dim lcidValue As Integer
             LCID = If(Integer.TryParse(qs("lcid"), lcidValue), lcidValue, 1033)
             LICID = qs("lic")
-            If SecureCrypt Then
-                Try
-                    LICID = HelpersNinjaTools.DecryptString(LICID, saltKey)
-                Catch ex As Security.Cryptography.CryptographicException
-                    LICID = ""
-                End Try
-            End If
+            If SecureCrypt Then LICID = HelpersNinjaTools.DecryptString(LICID, saltKey)
             If SchemeGUID > "" Then Profile = Profiles.GetProfile(SchemeGUID)
         End Sub
     End Class

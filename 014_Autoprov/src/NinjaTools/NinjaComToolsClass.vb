@@ -4,8 +4,8 @@ Imports System.Text
 Namespace NinjaTools
     ''' <summary>
     ''' String encryption keyed by a string: AES-256-CBC with a random IV and an HMAC-SHA256 tag,
-    ''' both keys derived from the key string, as Base64 text. Decrypting with another key throws.
-    ''' Nothing or "" stays "".
+    ''' both keys derived from the key string, as Base64 text. Text that doesn't decrypt under the key
+    ''' (not Base64, too short, another key) gives "", as Nothing or "" does.
     ''' </summary>
     Public Class NinjaComToolsClass
         Private Const IvLength As Integer = 16
@@ -31,11 +31,16 @@ Namespace NinjaTools
             If String.IsNullOrEmpty(cipherText) Then Return ""
             Dim aesKey As Byte() = Nothing, macKey As Byte() = Nothing
             DeriveKeys(key, aesKey, macKey)
-            Dim all As Byte() = Convert.FromBase64String(cipherText.Replace(" ", "+"))
-            If all.Length < IvLength + 16 + TagLength Then Throw New CryptographicException("The text is not an encrypted string.")
+            Dim all As Byte()
+            Try
+                all = Convert.FromBase64String(cipherText.Replace(" ", "+"))
+            Catch ex As FormatException
+                Return ""
+            End Try
+            If all.Length < IvLength + 16 + TagLength Then Return ""
             Dim data As Byte() = all.Take(all.Length - TagLength).ToArray()
             Using hmac As New HMACSHA256(macKey)
-                If Not hmac.ComputeHash(data).SequenceEqual(all.Skip(data.Length)) Then Throw New CryptographicException("Wrong key or damaged text.")
+                If Not hmac.ComputeHash(data).SequenceEqual(all.Skip(data.Length)) Then Return ""
             End Using
             Using aes As Aes = Aes.Create()
                 aes.Key = aesKey
