@@ -85,9 +85,11 @@ Public Class DevPagesTests
         Assert.Equal(first & last, agents(2).SelectSingleNode("FirstName").InnerText & agents(2).SelectSingleNode("LastName").InnerText)
         Assert.Equal(4, agents(2).SelectNodes("SipAccounts/SipAccount").Count)
 
-        Dim page = Click("dev/xmlAccountsImporter/sendAccounts.aspx", "btn_send", Text.Encoding.UTF8.GetBytes(xml.OuterXml))
-        Assert.Equal(200, page.Status)
-        Assert.Matches("&lt;XmlAccountsImporter_Response [^<]*&lt;Exceptions /&gt;", page.Body)
+        For sends = 1 To 3   ' each Send closes the importer's answer, so later Sends still reach it
+            Dim page = Click("dev/xmlAccountsImporter/sendAccounts.aspx", "btn_send", Text.Encoding.UTF8.GetBytes(xml.OuterXml))
+            Assert.Equal(200, page.Status)
+            Assert.Matches("&lt;XmlAccountsImporter_Response [^<]*&lt;Exceptions /&gt;", page.Body)
+        Next
         Dim agentGuids = agents.Cast(Of Xml.XmlNode).Select(Function(a) CObj(a.SelectSingleNode("CRMAgentGUID").InnerText)).ToArray()
         Assert.Equal(3, CInt(TestSite.RunSql("SELECT COUNT(*) FROM NinjaAccounts WHERE GUID IN (@p0, @p1, @p2)", agentGuids)))
     End Sub

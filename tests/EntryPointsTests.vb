@@ -45,7 +45,43 @@ Public Class EntryPointsTests
         Dim unknown As String = NewGuid()
         Assert.Equal("9", Xml(Http($"poll2.aspx?lic=PC-P2&sch={unknown}").Body).SelectSingleNode("//Error/@Code").Value)
         Assert.Equal("4", Xml(Http("poll.aspx?lic=PC-P2").Body).SelectSingleNode("//Error/@Code").Value)
+        ' With sc=1 a lic that is not encrypted counts as none; the answer is encrypted with the salt key ("" unlicensed).
+        Assert.Equal("3", Xml(HelpersAutoprov.HelpersNinjaTools.DecryptString(Http($"poll.aspx?sc=1&lic=PC-P2&sch={unknown}").Body, "")).SelectSingleNode("//Error/@Code").Value)
         Assert.Equal(0L, RunSql("SELECT COUNT(*) FROM NinjaPolls WHERE SchemeGUID=@p0", unknown))
+    End Sub
+
+    ''' <summary>
+    ''' Behind a licence built in memory with the ACS reload module: an ACS user whose scheme's ACS server (the
+    ''' stand-in) answers parameters gets Reload with an action id, not the account's command.
+    ''' </summary>
+    <Fact>
+    Public Sub Poll_Licensed_ACSUserWithParametersGetsReload()
+        Const Salt As String = "poll-salt"
+        Dim scheme As String = NewScheme(), account As String = NewGuid(), acsServer As String = $"http://127.0.0.1:{Environment.GetEnvironmentVariable("ACS_PORT")}/"
+        RunSql("UPDATE ninja_schemes SET ACSActive=1, ACSServer=@p1 WHERE GUID=@p0", scheme, acsServer)
+        RunSql("INSERT INTO NinjaAccounts (GUID, SchemeGUID, pollIndex) VALUES (@p0, @p1, 3)", account, scheme)
+        Using acs As New Net.WebClient
+            acs.UploadValues(acsServer & "users/acs-" & account, "PUT", New Specialized.NameValueCollection From {{"password", "acs-pw"}, {"\ProjectSpecial\Token", "t"}})
+        End Using
+        Dim lic As New AutoprovLibs.ServerLicense.Lic With {.Err = AutoprovLibs.ServerLicense.Enums.LicError.Success, .saltKey = Salt}
+        lic.Modules.Add(New AutoprovLibs.ServerLicense.LicModule With {.Module = AutoprovLibs.ServerLicense.Enums.Modules.ACS_Reload, .Enabled = True})
+        Dim enc = Function(value As String) Web.HttpUtility.UrlEncode(HelpersAutoprov.HelpersNinjaTools.EncryptString(value, Salt))
+
+        Dim output As New StringWriter
+        Dim context As New Web.HttpContext(New Web.Hosting.SimpleWorkerRequest("/", AppDomain.CurrentDomain.BaseDirectory, "poll.aspx",
+            $"lic=PC-P3&lcid=1033&sch={scheme}&acc={account}&aid=&acs_username={enc("acs-" & account)}&acs_password={enc("acs-pw")}", output))
+        context.Application("AppVarName_License") = lic
+        Web.HttpContext.Current = context
+        Try
+            Global_pages.Poll.ResponsePage()
+            context.Response.Flush()
+        Finally
+            context.Application.Remove("AppVarName_License")
+            Web.HttpContext.Current = Nothing
+        End Try
+        Dim command = Xml(output.ToString()).SelectSingleNode("/Response/Command")
+        Assert.Equal("Reload", command.Attributes("Value").Value)
+        Assert.Equal(6, command.Attributes("ActionID").Value.Length)
     End Sub
 
     <Fact>

@@ -154,28 +154,53 @@ Public Class PartnerApiTests
         End Function
     End Class
 
+    ''' <summary>
+    ''' Sync is a feature of the server licence: the site as started (unlicensed, salt key "") answers a peer's
+    ''' requests with no rows and removes nothing; behind a licence built in memory with sync on they are answered.
+    ''' </summary>
     <Fact>
-    Public Sub SyncAndLicenseRemoval_OfAPeer()
+    Public Sub SyncAndLicenseRemoval_OfAPeer_OnlyWithSyncLicensed()
         Dim key As String = NewKey(NewScheme("127.0.0.1"), "PC1-A")
-        ' The site runs unlicensed: its salt key is "".
-        Dim pack = Function(query As String) Encoding.UTF8.GetBytes(HelpersAutoprov.HelpersNinjaTools.EncryptString(query, ""))
-        Dim answer As Byte() = New Net.WebClient().UploadData(TestSite.BaseUrl & "services.aspx?sync_phone_licenses", pack("RequestType=2&LicenseKey=" & key))
-        Dim sync = HelpersObnorelPublic.Data.DeserializeObject(Of v2.Structures.Sync.SyncResponse)(answer, True, "")
-        Assert.Equal(key & "|PC1-A", sync.LicenseCodes.Single().LicenseKey & "|" & sync.LicenseCodesPhoneIDs.Single().PhoneId)
+        Dim pack = Function(query As String, salt As String) Encoding.UTF8.GetBytes(HelpersAutoprov.HelpersNinjaTools.EncryptString(query, salt))
+        Dim answer As Byte() = New Net.WebClient().UploadData(TestSite.BaseUrl & "services.aspx?sync_phone_licenses", pack("RequestType=2&LicenseKey=" & key, ""))
+        Assert.Empty(HelpersObnorelPublic.Data.DeserializeObject(Of v2.Structures.Sync.SyncResponse)(answer, True, "").LicenseCodes)
+        Assert.Equal(200, TestSite.Http("services.aspx?license_removal", pack("LicenseKey=" & key, "")).Status)
+        Assert.Equal(1L, TestSite.RunSql("SELECT COUNT(*) FROM ninja_keys_license_codes WHERE LicenseKey=@p0", key))
 
-        Assert.Equal(200, TestSite.Http("services.aspx?license_removal", pack("LicenseKey=" & key)).Status)
-        Assert.Equal(0L, TestSite.RunSql("SELECT COUNT(*) FROM ninja_keys_license_codes c JOIN ninja_keys_license_codes_phoneids p USING (LicenseKey) WHERE LicenseKey=@p0", key))
+        Dim lic As New ServerLicense.Lic With {.Err = ServerLicense.Enums.LicError.Success, .saltKey = "peer-salt", .enableSync = True}
+        Dim syncBody As Byte() = pack("RequestType=2&LicenseKey=" & key, "peer-salt"), removalBody As Byte() = pack("LicenseKey=" & key, "peer-salt")
+        Dim sync = HelpersAutoprov.dbSync.PhoneLicensing.ReceiveSyncRequest(lic, New MemoryStream(syncBody), syncBody.Length)
+        Assert.Equal(key & "|PC1-A", sync.LicenseCodes.Single().LicenseKey & "|" & sync.LicenseCodesPhoneIDs.Single().PhoneId)
+        Assert.True(HelpersAutoprov.dbSync.PhoneLicensing.ReceiveLicenseRemovalFromPrimary(lic, New MemoryStream(removalBody), removalBody.Length))
+        Assert.Equal(0L, TestSite.RunSql("SELECT COUNT(*) FROM ninja_keys_license_codes_phoneids WHERE LicenseKey=@p0", key))
         Assert.Equal(0L, TestSite.RunSql("SELECT COUNT(*) FROM ninja_keys_license_codes WHERE LicenseKey=@p0", key))
     End Sub
 
+    ''' <summary>A licence request packed with another key than the session's has no Data table: nothing is done.</summary>
     <Fact>
-    Public Sub GetLog_MailsTheLogOfTheKind()
+    Public Sub RequestLicense_PackedWithAnotherKey_DoesNothing()
+        Dim ds As New System.Data.DataSet
+        ds.Tables.Add("Data").Columns.Add("RequestType", GetType(Integer))
+        ds.Tables("Data").Rows.Add(CInt(HelpersAutoprov.Enums.ServiceRequestType.request_new_key))
+        Dim answer As Byte() = New Net.WebClient().UploadData(TestSite.BaseUrl & "services.aspx?request_license&sessionid=s1", HelpersObnorelPublic.Data.SerializeDataset(ds, True, "other-key"))
+        Dim response = HelpersObnorelPublic.Data.DeserializeObject(Of AutoprovSharedLibs.Licenser.RequestLicense)(answer, True, "s1LICENSING_SESSION_KEY_PLACEHOLDER")
+        Assert.False(response.TaskDone)
+        Assert.Null(response.LicenseKey)
+    End Sub
+
+    <Fact>
+    Public Sub GetLog_MailsTheEntriesOfTheKind_NewestFirst()
         Dim mails As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.run/mail"))
         Dim before As Date = Now.AddSeconds(-1)
-        TestSite.Http("poll.aspx")
+        Dim first As String = "FIRST-" & TestSite.NewGuid(), second As String = "SECOND-" & TestSite.NewGuid()
+        TestSite.Http("poll.aspx?lic=" & first)
+        TestSite.Http("poll.aspx?lic=" & second)
         Assert.Equal(200, TestSite.Http("services.aspx?get_log&log_type=poll").Status)
         Dim mail As String = File.ReadAllText(New DirectoryInfo(mails).GetFiles("*.eml").Where(Function(f) f.LastWriteTime >= before).Single().FullName)
         Assert.Contains("Subject: weltavo.com logging, log_type 2 (poll)", mail)
+        Dim entries = Text.RegularExpressions.Regex.Matches(mail, "<pre[^>]*>(.*?)</pre>", Text.RegularExpressions.RegexOptions.Singleline).Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value).ToList()
+        Assert.Equal(0, entries.FindIndex(Function(e) e.Contains(second)))
+        Assert.Equal(1, entries.FindIndex(Function(e) e.Contains(first)))
     End Sub
 
     <Fact>

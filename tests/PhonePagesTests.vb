@@ -116,7 +116,7 @@ Public Class PhonePagesTests
     End Sub
 
     <Fact>
-    Public Sub Xwcg_Licensed_UnknownSchemeGetsADemoApr()
+    Public Sub Xwcg_Licensed_UnknownSchemeOrUndecryptableLicGetsADemoApr()
         Dim phone As String = "PC9-" & NewGuid()
         RunSql("DELETE FROM NinjaParams WHERE GUID='0000000000000000000000000phone02'")
         RunSql("INSERT INTO NinjaParams (GUID, SchemeGUID, paramsType, params) VALUES ('0000000000000000000000000phone02', '', 2, @p0)", "\System\Language=en")
@@ -127,6 +127,23 @@ Public Class PhonePagesTests
         Assert.Contains("\System\IsDemoVersion=1", apr)
         Assert.Equal(CInt(AutoprovConsts.ErrorTypes.invalidParamId), CInt(RunSql("SELECT errorIndex FROM NinjaLogs WHERE reqLIC=@p0", phone)))
         Assert.Equal(0L, CLng(RunSql("SELECT COUNT(*) FROM NinjaPolls WHERE LICID=@p0", phone)))
+
+        ' A lic encrypted with another key counts as none.
+        apr = Xwcg($"id={Enc(NewGuid())}&lic={HttpUtility.UrlEncode(EncryptString(phone, "other-salt"))}")
+        Assert.Contains($"message.aspx?type={CInt(AutoprovConsts.MessageTypes.invalidParamLic_Demo)}&lcid=1033", apr)
+        Assert.Contains("\System\IsDemoVersion=1", apr)
+    End Sub
+
+    <Fact>
+    Public Sub Login_OfAnAgentImportedFromTheCrm_GivesItsFirstSipCredentials()
+        Dim agent As String = NewGuid()
+        Http("services.aspx?import_crm_accounts", Encoding.UTF8.GetBytes(
+             $"<Provisioning><Tasks><Task><Agents><Agent SchemeGUID=""{NewGuid()}"" Active=""1"" CRMAgentGUID=""{agent}"" IntUsername=""i{agent}"" IntPassword=""pw-crm""><SipAccounts>" &
+             "<SipAccount Index=""1"" Username=""second"" /><SipAccount Index=""0"" DisplayName=""Ben"" Username=""first"" AuthUsername=""auth-first"" Password=""pw-first"" />" &
+             "</SipAccounts></Agent></Agents></Task></Tasks></Provisioning>"))
+        Dim page As String = PostForm("login.aspx", New NameValueCollection From {{"tBox_LoginName", "i" & agent}, {"tBox_LoginPsw", "pw-crm"}, {"btn_Login", "Login"}})
+        Dim value = Function(tag As String) DecryptString(Regex.Match(page, $"<{tag} value=""([^""]*)""").Groups(1).Value, "")
+        Assert.Equal("first|pw-first|Ben|auth-first", String.Join("|", value("UserName"), value("Password"), value("DisplayName"), value("AuthUserName")))
     End Sub
 
     <Fact>

@@ -240,7 +240,7 @@ Public Class Global_pages
 
                 ''-------------------------------------------------- 
                 Try
-                    ACSPoll(urlParams, wizardLicCheckParam, urlParams.SchemeGUID, urlParams.LICID, urlParams.LCID, urlParams.ACSUsername, urlParams.ACSPassword, pXlic)
+                    If ACSPoll(urlParams, wizardLicCheckParam, urlParams.SchemeGUID, urlParams.LICID, urlParams.LCID, urlParams.ACSUsername, urlParams.ACSPassword, pXlic) Then Exit Sub
                 Catch ex As Exception
                 End Try
 
@@ -544,7 +544,7 @@ ReadShutdownVariables:
             Return xmlCloudResult
         End Function
         ''--------------------------------------------------------------------------------
-        Private Shared Sub ACSPoll(ByVal URLParams As IncomingParams.Poll, ByVal profileLicensingEnabled As Boolean, ByVal schemeGUID As String, ByVal licid As String, ByVal lcid As Int32, ByVal acs_username As String, ByVal acs_password As String, ByVal lic As Lic)
+        Private Shared Function ACSPoll(ByVal URLParams As IncomingParams.Poll, ByVal profileLicensingEnabled As Boolean, ByVal schemeGUID As String, ByVal licid As String, ByVal lcid As Int32, ByVal acs_username As String, ByVal acs_password As String, ByVal lic As Lic) As Boolean
             If acs_username > "" And acs_password > "" Then
                 If ModuleIsenabled(lic, ServerLicense.Enums.Modules.ACS_Reload) Then
                     Dim ACSServer As String = Queries2.Poll.GetACSServer(schemeGUID)
@@ -561,12 +561,13 @@ ReadShutdownVariables:
                                 ''------ poll:
                                 Dim actionId As String = GetRandomString(6, RamdomType.All_chars)
                                 ResponsePoll(URLParams, profileLicensingEnabled, Polls.Reload, actionId, "", "", False, False)
+                                Return True
                             End If
                         End If
                     End If
                 End If
             End If
-        End Sub
+        End Function
         ''--------------------------------------------------------------------------------
         Private Enum Errors As Int32
             NotSet = 0

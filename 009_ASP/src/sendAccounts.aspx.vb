@@ -231,6 +231,7 @@ Partial Public Class dev_xmlAccountsImporter_sendAccounts
         Dim intLength As Integer = Convert.ToInt32(objSW.ContentLength)
         'Create your array.
         Dim xmlReqBytes = reader.ReadBytes(intLength)
+        objSW.Close()
         Dim xmlRespString As String = InOut.ByteArrayToString(xmlReqBytes)
         xmlResp.LoadXml(xmlRespString)
         lit_xml.Text = Server.HtmlEncode(XML.Converts.IndentXML(xmlResp))

@@ -7,7 +7,7 @@ Namespace AutoprovLibs.v2
     ''' <summary>
     ''' Imports the agents of a CRM accounts XML (Provisioning/Tasks/Task/Agents/Agent, values as
     ''' attributes or child elements, SIP accounts in SipAccounts/SipAccount) as accounts, keyed by
-    ''' CRMAgentGUID, with their credentials.
+    ''' CRMAgentGUID, with their credentials; those of Index 0 are the account row's own too.
     ''' </summary>
     Public Class XmlAccountsImporter
         Public Shared Function Import(request As Stream, length As Integer) As XmlAccountsImporter_Response
@@ -26,6 +26,10 @@ Namespace AutoprovLibs.v2
                     For Each sip As XmlNode In agent.SelectNodes("SipAccounts/SipAccount")
                         Sql.Execute(String.Format("INSERT INTO {0} (GUID, AccountGUID, CredentialsIndex, DisplayName, Username, AuthUsername, Password) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6)", credentials),
                                     System.Guid.NewGuid().ToString("N"), guid, CInt(Value(sip, "Index")), Value(sip, "DisplayName"), Value(sip, "Username"), Value(sip, "AuthUsername"), Value(sip, "Password"))
+                        If CInt(Value(sip, "Index")) = 0 Then
+                            Sql.Execute(String.Format("UPDATE {0} SET DisplayName=@p1, Username=@p2, AuthUsername=@p3, Password=@p4 WHERE GUID=@p0", accounts),
+                                        guid, Value(sip, "DisplayName"), Value(sip, "Username"), Value(sip, "AuthUsername"), Value(sip, "Password"))
+                        End If
                     Next
                 Next
             Catch ex As Exception

@@ -6,7 +6,7 @@ Namespace HelpersAutoprov.Log
     ''' <summary>
     ''' Log files, one per kind and day, in the folder that the setting LOG_REQUESTS_FILE_PATH names
     ''' (relative to the site's root), named &lt;yyyyMMdd&gt;_&lt;number of the kind&gt;_&lt;kind&gt;.log (the
-    ''' numbers of services.LogFileType). A write that fails is dropped.
+    ''' numbers of services.LogFileType). Each entry ends with a line "###". A write that fails is dropped.
     ''' </summary>
     Public Module LogFiles
         Private ReadOnly writeLock As New Object
@@ -18,7 +18,7 @@ Namespace HelpersAutoprov.Log
                 SyncLock writeLock
                     Directory.CreateDirectory(folder)
                     File.AppendAllText(Path.Combine(folder, String.Format("{0:yyyyMMdd}_{1}_{2}.log", Now, Array.IndexOf(kinds, kind) + 1, kind)),
-                                       String.Format("{0:yyyy-MM-dd HH:mm:ss}{1}{2}{3}", Now, vbTab, String.Join(vbTab, lines), Environment.NewLine))
+                                       String.Format("{0:yyyy-MM-dd HH:mm:ss}{1}{2}{3}###{3}", Now, vbTab, String.Join(vbTab, lines), Environment.NewLine))
                 End SyncLock
             Catch ex As Exception
             End Try

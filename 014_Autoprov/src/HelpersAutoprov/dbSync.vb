@@ -22,8 +22,13 @@ Namespace HelpersAutoprov.dbSync
             End Get
         End Property
 
+        ''' <summary>Sync is a feature of a valid server licence.</summary>
+        Private Function SyncEnabled(lic As ServerLicense.Lic) As Boolean
+            Return lic IsNot Nothing AndAlso lic.isValidLicence AndAlso lic.enableSync
+        End Function
+
         Public Function HaveSyncServer(lic As ServerLicense.Lic) As Boolean
-            Return lic IsNot Nothing AndAlso lic.enableSync AndAlso SyncServerURL > ""
+            Return SyncEnabled(lic) AndAlso SyncServerURL > ""
         End Function
 
         ''' <summary>
@@ -53,10 +58,11 @@ Namespace HelpersAutoprov.dbSync
             Return results
         End Function
 
-        ''' <summary>A peer's sync request: the key's code, parameter and phone rows and the GUIDs of its removed phones.</summary>
+        ''' <summary>A peer's sync request: the key's code, parameter and phone rows and the GUIDs of its removed phones (none without sync).</summary>
         Public Function ReceiveSyncRequest(lic As ServerLicense.Lic, request As Stream, length As Integer) As Sync.SyncResponse
-            Dim values = Unpack(request, length, lic.saltKey)
             Dim response As New Sync.SyncResponse
+            If Not SyncEnabled(lic) Then Return response
+            Dim values = Unpack(request, length, lic.saltKey)
             Dim key As String = values("LicenseKey")
             If String.IsNullOrEmpty(key) OrElse CInt(values("RequestType")) = Enums.Sync.RequestType.CheckConnectivity Then Return response
             Dim query = Function(table As dbTables) String.Format("SELECT * FROM {0} WHERE LicenseKey=@p0", DB.GetTableName(table))
@@ -71,8 +77,9 @@ Namespace HelpersAutoprov.dbSync
             HelpersObnorelPublic.HTTP.ResponseBYTE(HelpersObnorelPublic.Data.SerializeObject(response, True, saltKey), "data.bin", HelpersObnorelPublic.HTTP.ResponseType.DownloadFile, Nothing)
         End Sub
 
-        ''' <summary>The primary removed a key: its phone, parameter and code rows go here too. Answers whether a code row went.</summary>
+        ''' <summary>The primary removed a key: its phone, parameter and code rows go here too (not without sync). Answers whether a code row went.</summary>
         Public Function ReceiveLicenseRemovalFromPrimary(lic As ServerLicense.Lic, request As Stream, length As Integer) As Boolean
+            If Not SyncEnabled(lic) Then Return False
             Dim key As String = Unpack(request, length, lic.saltKey)("LicenseKey")
             If String.IsNullOrEmpty(key) Then Return False
             For Each table As dbTables In {dbTables.ninja_keys_license_codes_phoneids, dbTables.ninja_keys_license_codes_params}
