@@ -24,9 +24,10 @@ Namespace AutoprovLibs.v2
                                 Value(agent, "IntUsername"), Value(agent, "IntPassword"), Value(agent, "CostUnit"), Value(agent, "PCProvisioningCriteria") & "|" & Value(agent, "PCProvisioningAuth"))
                     Sql.Execute(String.Format("DELETE FROM {0} WHERE AccountGUID=@p0", credentials), guid)
                     For Each sip As XmlNode In agent.SelectNodes("SipAccounts/SipAccount")
+                        Dim index As Integer = CInt(Value(sip, "Index"))
                         Sql.Execute(String.Format("INSERT INTO {0} (GUID, AccountGUID, CredentialsIndex, DisplayName, Username, AuthUsername, Password) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6)", credentials),
-                                    System.Guid.NewGuid().ToString("N"), guid, CInt(Value(sip, "Index")), Value(sip, "DisplayName"), Value(sip, "Username"), Value(sip, "AuthUsername"), Value(sip, "Password"))
-                        If CInt(Value(sip, "Index")) = 0 Then
+                                    System.Guid.NewGuid().ToString("N"), guid, index, Value(sip, "DisplayName"), Value(sip, "Username"), Value(sip, "AuthUsername"), Value(sip, "Password"))
+                        If index = 0 Then
                             Sql.Execute(String.Format("UPDATE {0} SET DisplayName=@p1, Username=@p2, AuthUsername=@p3, Password=@p4 WHERE GUID=@p0", accounts),
                                         guid, Value(sip, "DisplayName"), Value(sip, "Username"), Value(sip, "AuthUsername"), Value(sip, "Password"))
                         End If
