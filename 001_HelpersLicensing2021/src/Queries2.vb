@@ -619,7 +619,7 @@ Partial Public Class Queries2
                     strSIPDisplayName = dataRow("strSIPDisplayName")
                 End If
             Catch ex As Exception
-
+                success = False
             End Try
 
 
@@ -745,7 +745,7 @@ Partial Public Class Queries2
                                                                        conditionAccounts, 0)
 
             Dim sqlPollReloads As String = "GUID, SchemeGUID, AccountGUID, PollActionID, PollDateLimit"
-            Dim conditionReloads As String = String.Format("PollActionID>'' AND {1}", schemeGUIDs, FieldDateLimit("PollDateLimit"))
+            Dim conditionReloads As String = String.Format("SchemeGUID IN ({0}) AND PollActionID>'' AND {1}", schemeGUIDs, FieldDateLimit("PollDateLimit"))
             dtPollReloads = HelpersObnorelPublic.SQL2.SELECT_FROM_TABLE(dbTableAccountReloads, sqlPollReloads,
                                                                        "", HelpersObnorelPublic.SQL2.OrderBY.NONE,
                                                                        conditionReloads, 0)
@@ -1218,6 +1218,7 @@ Partial Public Class Queries2
                                 End If
                             End If
                         Catch ex As Exception
+                            errors += 1
                             HelpersAutoprov.Log.WriteLog("ImportDatabase",
                                                          String.Format("Table: {0}, Exception: {1}", tableName, ex.Message))
                         End Try
