@@ -742,7 +742,7 @@ Public Class licensing_calranex_v2_license_TfrmLicenseSplash
         sbJs.AppendFormat("   $('#{0}').append($icon);", div_message_icon.ClientID)
         sbJs.AppendFormat("   $('#{0}').show();", div_section_message_footer.ClientID)
         sbJs.AppendLine("     if (config.statusText.length > 0) config.statusText = ' [{0}: {1}]'.format(config.status, config.statusText);")
-        sbJs.AppendLine("     if (!config.enable_xhr) config.statusText = '';")
+        sbJs.AppendLine("     if (!enable_xhr) config.statusText = '';")
         sbJs.AppendFormat("   $('#{0}').html('{{0}}{{1}}'.format(config.html, config.statusText));", div_message_body.ClientID)
         sbJs.AppendLine("     if (config.disableClose) {")
         sbJs.AppendFormat("       $('#{0}').modal({{ backdrop: 'static', keyboard: false }});", git_section_message.ClientID)

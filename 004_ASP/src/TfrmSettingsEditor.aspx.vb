@@ -483,7 +483,7 @@ Partial Public Class licensing_calranex_v2_license_TfrmSettingsEditor
 		js.AppendFormat("   $('#{0}').show();", div_section_message_footer.ClientID)
 
 		js.AppendLine("     if (config.statusText.length > 0) config.statusText = ' [{0}: {1}]'.format(config.status, config.statusText);")
-		js.AppendLine("     if (!config.enable_xhr) config.statusText = '';")
+		js.AppendLine("     if (!enable_xhr) config.statusText = '';")
 		js.AppendFormat("   $('#{0}').html('{{0}}{{1}}'.format(config.html, config.statusText));", div_message_body.ClientID)
 
 		js.AppendLine("     if (config.disableClose) {")
