@@ -44,6 +44,11 @@ Public Class dev_dev_RequestFromObnorel
         ' arguments.
         HelpersObnorelPublic.HTTP.RequestPostFromURL(uri, data, 60, response, responseCode, exp)
 
+        If exp IsNot Nothing OrElse CInt(responseCode) < 200 OrElse CInt(responseCode) >= 300 OrElse response Is Nothing Then
+            Me.Trace.Warn("RequestFromObnorel", String.Format("Request failed with status {0}.", responseCode), exp)
+            Return
+        End If
+
         Dim objResp = HelpersObnorelPublic.Data.DeserializeObject(Of AutoprovSharedLibs.Structures.ObnorelAdmin.Response.ResponseEnableP2PEncryption)(response, True, pSessionID)
     End Sub
 
