@@ -55,6 +55,10 @@ Public Class dev_dev_syncOneLicense
 
             HelpersObnorelPublic.HTTP.RequestPostFromURL(serviceURL, requestData, 3, responseData, statusCode, requestException)
 
+            If requestException IsNot Nothing OrElse statusCode <> System.Net.HttpStatusCode.OK OrElse responseData Is Nothing Then
+                Exit Sub
+            End If
+
             Dim serviceResponse As AutoprovSharedLibs.Structures.Response.LicenseCodeSet = HelpersObnorelPublic.Data.DeserializeObject(Of AutoprovSharedLibs.Structures.Response.LicenseCodeSet)(responseData, True, requestGUID)
 
             Dim debugStop As String = ""
