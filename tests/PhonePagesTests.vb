@@ -156,7 +156,9 @@ Public Class PhonePagesTests
         Dim page As String = login("pw-int")
         Assert.Contains("Your login was successfull.", page)
         Assert.Equal("u" & account, DecryptString(Regex.Match(page, "<UserName value=""([^""]*)""").Groups(1).Value, ""))
-        Assert.Contains("Login error!", login("wrong"))
+        page = login("wrong")
+        Assert.Contains("Login error!", page)
+        Assert.DoesNotContain("value=""wrong""", page)
     End Sub
 
     <Fact>

@@ -157,6 +157,7 @@ Namespace ASP
             ctl.ApplyStyleSheetSkin(Me)
             ctl.ID = "tBox_LoginPsw"
             ctl.Columns = 20
+            ctl.TextMode = TextBoxMode.Password
             Return ctl
         End Function
 
