@@ -56,7 +56,7 @@ Public Class bandWidth
 
                 'Esta es la parte que valida que agente estamos utilizando, si coincide se le carga
                 'el tamaño configurado para el agente, que es generalmente de 2 megas
-                If User_Agent.ToLower.IndexOf(Agent.ToLower) > -1 Then
+                If User_Agent IsNot Nothing AndAlso User_Agent.ToLower.IndexOf(Agent.ToLower) > -1 Then
                     If Length = 0 Then
                         'Se asigna el tamaño predeterminado tambien puede venir como parametro por la url
                         Length = BandWidth_Literal_Must_Agent_Data_Size
