@@ -51,7 +51,7 @@ Public Class PhonePagesTests
         Environment.CurrentDirectory = web
         XwcgPage.Given = New HttpContext(New Hosting.SimpleWorkerRequest("/", web, "xwcg.aspx", query, output))
         XwcgPage.Given.Application("AppVarName_License") = New ServerLicense.Lic With {.Err = ServerLicense.Enums.LicError.Success, .saltKey = Salt,
-            .autoprovURL = "http://autoprov.test/", .enableACS = True, .activatePollTimer = True, .pollTimer = 60}
+            .autoprovURL = "http://autoprov.test/", .enableFallback = True, .serverGUID = "srv-1", .enableACS = True, .activatePollTimer = True, .pollTimer = 60}
         HttpContext.Current = Nothing
         Try
             Call New XwcgPage().ProcessRequest(XwcgPage.Given)
@@ -112,6 +112,7 @@ Public Class PhonePagesTests
         Assert.Contains($"\ProjectSpecial\Token=tok-{account}", apr)
         Assert.Contains($"http://autoprov.test/poll.aspx?lic=PC1-A&lcid=1031&sch={scheme}&acc={account}&aid=---ActivationID---&acs_username=", apr)
         Assert.Contains("\System\IsDemoVersion=0", apr)
+        Assert.Contains("\Media\Wizard\BandWidthURL=http://autoprov.test/bandWidth.aspx?server_guid=srv-1", apr)
         Assert.Equal(1L, CLng(RunSql("SELECT COUNT(*) FROM NinjaPolls WHERE SchemeGUID=@p0 AND LICID='PC1-A'", scheme)))
     End Sub
 
@@ -127,6 +128,11 @@ Public Class PhonePagesTests
         Assert.Contains("\System\IsDemoVersion=1", apr)
         Assert.Equal(CInt(AutoprovConsts.ErrorTypes.invalidParamId), CInt(RunSql("SELECT errorIndex FROM NinjaLogs WHERE reqLIC=@p0", phone)))
         Assert.Equal(0L, CLng(RunSql("SELECT COUNT(*) FROM NinjaPolls WHERE LICID=@p0", phone)))
+
+        ' No id is the id's error, not the lic's.
+        apr = Xwcg($"lic={Enc(phone & "-noid")}")
+        Assert.Contains($"message.aspx?type={CInt(AutoprovConsts.MessageTypes.invalidParamId_Demo)}&lcid=1033", apr)
+        Assert.Equal(CInt(AutoprovConsts.ErrorTypes.invalidParamId), CInt(RunSql("SELECT errorIndex FROM NinjaLogs WHERE reqLIC=@p0", phone & "-noid")))
 
         ' A lic encrypted with another key counts as none.
         apr = Xwcg($"id={Enc(NewGuid())}&lic={HttpUtility.UrlEncode(EncryptString(phone, "other-salt"))}")

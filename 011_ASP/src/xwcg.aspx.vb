@@ -209,7 +209,7 @@ Partial Public Class xwcg
   Private Function check_reqID() As Boolean
     If _reqID = "" Then
       Dim scheme As New Autoprov.Structures.DB.Scheme
-      responseKey(False, False, False, False, scheme, Nothing, "", "", MessageTypes.invalidParamId_Demo, ErrorTypes.invalidParamLic)
+      responseKey(False, False, False, False, scheme, Nothing, "", "", MessageTypes.invalidParamId_Demo, ErrorTypes.invalidParamId)
 
       Return False
     End If
@@ -573,13 +573,13 @@ Partial Public Class xwcg
         End If
       End If
 
-      Dim messageUrl As String = String.Format("{0}{1}{2}{3}", _licAutoprovURL, "message.aspx", msgString, __tmp_fallbackVar)
+      Dim messageUrl As String = String.Format("{0}{1}{2}{3}", _licAutoprovURL, "message.aspx", msgString, IIf(msgString = "", Replace(__tmp_fallbackVar, "&", "?", 1, 1), __tmp_fallbackVar))
       serializeParams(params, True, True, "\AutoProvisioning\AfterAutoProvImportedMessageInfoURL", messageUrl)
 
       '----------------------------------------------------------------------------------
       'add bandwidth config url
       '----------------------------------------------------------------------------------
-      Dim biConfigValue As String = _licAutoprovURL & "bandWidth.aspx" & __tmp_fallbackVar
+      Dim biConfigValue As String = _licAutoprovURL & "bandWidth.aspx" & Replace(__tmp_fallbackVar, "&", "?", 1, 1)
       serializeParams(params, True, True, "\Media\Wizard\BandWidthURL", biConfigValue)
 
 
@@ -882,7 +882,7 @@ Partial Public Class xwcg
 
     For Each param As String In splittedParams
       If param > "" Then
-        If Not param.ToLower.StartsWith(inParamName.ToLower) Then
+        If Not param.ToLower.StartsWith(inParamName.ToLower & "=") Then
           s.AppendFormat("{0}{1}", param, "|")
         Else
           foundParamName = True
