@@ -169,7 +169,7 @@ Public Class licensing_calranex_v2_license_TfrmLicenseSplash
         Response.Headers.Add("melvarex_provisioning", "valid")
 
         'device counter
-        Consts.Licensing.TEMP_Counter = CInt(0)
+        Consts.Licensing.TEMP_Counter = 0
 
         'register javascript file - jQuery
         HelpersObnorelPublic.Scripts.RegisterFileHeader(Me.Page, "~/js/jquery.js", True)

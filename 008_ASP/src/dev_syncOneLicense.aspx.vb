@@ -60,8 +60,6 @@ Public Class dev_dev_syncOneLicense
             End If
 
             Dim serviceResponse As AutoprovSharedLibs.Structures.Response.LicenseCodeSet = HelpersObnorelPublic.Data.DeserializeObject(Of AutoprovSharedLibs.Structures.Response.LicenseCodeSet)(responseData, True, requestGUID)
-
-            Dim debugStop As String = ""
         End If
     End Sub
 End Class
