@@ -198,9 +198,9 @@ Partial Public Class dev_xmlAccountsImporter_sendAccounts
         requestStream.Flush()
         requestStream.Close()
 
-        Dim objSW As System.Net.WebResponse = Nothing
+        Dim webResponse As System.Net.WebResponse = Nothing
         Try
-            objSW = WebReq.GetResponse()
+            webResponse = WebReq.GetResponse()
         Catch wex As WebException
             Dim _inex As Exception = wex
             Dim lastErrorText As String = ""
@@ -222,17 +222,17 @@ Partial Public Class dev_xmlAccountsImporter_sendAccounts
             Exit Sub
 
         End Try
-        If objSW Is Nothing Then
+        If webResponse Is Nothing Then
             Exit Sub
         End If
-        Dim responseStream As System.IO.Stream = objSW.GetResponseStream
+        Dim responseStream As System.IO.Stream = webResponse.GetResponseStream
         Dim reader As New System.IO.BinaryReader(responseStream)
         'Read the length of the information the server is passing.
-        Dim intLength As Integer = Convert.ToInt32(objSW.ContentLength)
+        Dim intLength As Integer = Convert.ToInt32(webResponse.ContentLength)
         'Create your array.
-        Dim xmlReqBytes = reader.ReadBytes(intLength)
-        objSW.Close()
-        Dim xmlRespString As String = InOut.ByteArrayToString(xmlReqBytes)
+        Dim xmlRespBytes = reader.ReadBytes(intLength)
+        webResponse.Close()
+        Dim xmlRespString As String = InOut.ByteArrayToString(xmlRespBytes)
         xmlResp.LoadXml(xmlRespString)
         lit_xml.Text = Server.HtmlEncode(XML.Converts.IndentXML(xmlResp))
 

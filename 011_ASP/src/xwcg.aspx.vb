@@ -477,7 +477,7 @@ Partial Public Class xwcg
       '----------------------------------------------------------------------------------
       'add fallback vars TO THE SIP CONFIG URLS >DUE TO PHONELIMITS<
       '----------------------------------------------------------------------------------
-      Dim __tmp_fallbackVar As String = IIf(_licEnableFallback And _licServerGUID > "", "&server_guid=" & _licServerGUID, "")
+      Dim fallbackQuery As String = IIf(_licEnableFallback And _licServerGUID > "", "&server_guid=" & _licServerGUID, "")
 
       '----------------------------------------------------------------------------------
       Dim _acs_username As String = HelpersAutoprov.HelpersNinjaTools.EncryptString(_reqACSUsername, _licSaltKey)
@@ -505,7 +505,7 @@ Partial Public Class xwcg
       End If
 
       '-----
-      sb.Append(__tmp_fallbackVar)
+      sb.Append(fallbackQuery)
       '
       Dim fetchOnlyPollFetchUrl As String = String.Format("{0}{1}?{2}", _licAutoprovURL, "poll.aspx", sb.ToString)
       Dim fetchOnlyPollFetchUrl2nd As String = Replace(fetchOnlyPollFetchUrl, "poll.aspx", "poll2.aspx", 1, 1, CompareMethod.Text)
@@ -555,7 +555,7 @@ Partial Public Class xwcg
       tmpStr = HelpersAutoprov.Params.GetParamValue(params, "\System\Contacts\ContactURLs", paramSeparator)
 
       If tmpStr = "" Then
-        tmpStr = String.Format("[URLS]{0}1={1}{2}{3}", New String() {"::", _licAutoprovURL, "contacts.aspx?id=<$tagstr>", __tmp_fallbackVar})
+        tmpStr = String.Format("[URLS]{0}1={1}{2}{3}", New String() {"::", _licAutoprovURL, "contacts.aspx?id=<$tagstr>", fallbackQuery})
       End If
 
       serializeParams(params, True, True, "\System\Contacts\ContactURLs", tmpStr)
@@ -573,13 +573,13 @@ Partial Public Class xwcg
         End If
       End If
 
-      Dim messageUrl As String = String.Format("{0}{1}{2}{3}", _licAutoprovURL, "message.aspx", msgString, IIf(msgString = "", Replace(__tmp_fallbackVar, "&", "?", 1, 1), __tmp_fallbackVar))
+      Dim messageUrl As String = String.Format("{0}{1}{2}{3}", _licAutoprovURL, "message.aspx", msgString, IIf(msgString = "", Replace(fallbackQuery, "&", "?", 1, 1), fallbackQuery))
       serializeParams(params, True, True, "\AutoProvisioning\AfterAutoProvImportedMessageInfoURL", messageUrl)
 
       '----------------------------------------------------------------------------------
       'add bandwidth config url
       '----------------------------------------------------------------------------------
-      Dim biConfigValue As String = _licAutoprovURL & "bandWidth.aspx" & Replace(__tmp_fallbackVar, "&", "?", 1, 1)
+      Dim biConfigValue As String = _licAutoprovURL & "bandWidth.aspx" & Replace(fallbackQuery, "&", "?", 1, 1)
       serializeParams(params, True, True, "\Media\Wizard\BandWidthURL", biConfigValue)
 
 
