@@ -165,6 +165,17 @@ Public Class PhonePagesTests
         page = login("wrong")
         Assert.Contains("Login error!", page)
         Assert.DoesNotContain("value=""wrong""", page)
+
+        ' With encryption off, a stored value with quotes and markup still gives a well-formed block.
+        RunSql("UPDATE NinjaAccounts SET DisplayName=@p1 WHERE GUID=@p0", account, "Anna ""A&B"" <i>")
+        RunSql("UPDATE NinjaConfig SET UseCryptedParams=0")
+        Try
+            page = login("pw-int")
+        Finally
+            RunSql("UPDATE NinjaConfig SET UseCryptedParams=1")
+        End Try
+        Dim block As String = Regex.Match(page, "<!-- REGISTER-WIZARD\s*(.*)REGISTER-WIZARD -->", RegexOptions.Singleline).Groups(1).Value
+        Assert.Equal("Anna ""A&B"" <i>", XDocument.Parse(block).Root.Element("DisplayName").@value)
     End Sub
 
     <Fact>

@@ -234,14 +234,14 @@ Public Class login
         sb.Append(newLine)
         sb.Append("<Success value=""1"" />")
 
-        ' Values are inserted exactly as they stand, so with encryption off they appear in clear
-        ' in the page source.
-        sb.AppendFormat("<UserName value=""{0}"" c=""1"" />", strUsername)
-        sb.AppendFormat("<Password value=""{0}"" c=""1"" />", strPassword)
+        ' Values are only escaped for the XML attribute; with encryption off they appear in
+        ' clear in the page source.
+        sb.AppendFormat("<UserName value=""{0}"" c=""1"" />", System.Security.SecurityElement.Escape(strUsername))
+        sb.AppendFormat("<Password value=""{0}"" c=""1"" />", System.Security.SecurityElement.Escape(strPassword))
 
-        sb.AppendFormat("<DisplayName value=""{0}"" c=""1"" />", strDisplayname)
+        sb.AppendFormat("<DisplayName value=""{0}"" c=""1"" />", System.Security.SecurityElement.Escape(strDisplayname))
 
-        sb.AppendFormat("<AuthUserName value=""{0}"" c=""1"" />", strAuthUsername)
+        sb.AppendFormat("<AuthUserName value=""{0}"" c=""1"" />", System.Security.SecurityElement.Escape(strAuthUsername))
 
         sb.Append(newLine)
         sb.Append("</Response>")
